@@ -1,0 +1,52 @@
+Imports System.Drawing
+Imports System.Net
+Imports System.IO
+
+Public Class ImageFunctions
+
+    Public Shared Function ResizeImage(ByVal Image As Image, ByVal Width As Integer, ByVal Height As Integer) As Bitmap
+        Dim func As Bitmap = New Bitmap(Width, Height)
+        Dim Grfx As Graphics = Graphics.FromImage(func)
+        Grfx.DrawImage(Image, New Rectangle(0, 0, Width, Height), 0, 0, Image.Width, Image.Height, GraphicsUnit.Pixel)
+        Return func
+    End Function
+
+
+    Public Shared Function GetSize(ByVal Bitmap As Bitmap, ByVal MaxWidthOrHeight As Integer) As Size
+        Dim NewWidth As Integer = 0
+        Dim NewHeight As Integer = 0
+
+        Dim oldWidth As Integer
+        Dim oldHeight As Integer
+
+        If Bitmap.Width > Bitmap.Height Then
+            NewWidth = MaxWidthOrHeight
+            oldHeight = Bitmap.Height
+            NewHeight = ((oldHeight / (Bitmap.Width / MaxWidthOrHeight)))
+        Else
+            NewHeight = MaxWidthOrHeight
+            oldWidth = Bitmap.Width
+            NewWidth = ((oldWidth / (Bitmap.Height / MaxWidthOrHeight)))
+        End If
+
+        Dim GivenSize As Size = New Size(NewWidth, NewHeight)
+        Return GivenSize
+    End Function
+
+    Public Shared Function LoadImageFromUrl(ByRef URL As String) As Bitmap
+        Dim HttpWebRequest As HttpWebRequest = CType(WebRequest.Create(URL), HttpWebRequest)
+        Dim HttpWebRespone As HttpWebResponse = CType(HttpWebRequest.GetResponse, HttpWebResponse)
+        Dim Image As Image = Image.FromStream(HttpWebRespone.GetResponseStream)
+        HttpWebRespone.Close()
+        Return Image
+    End Function
+
+    Public Shared Function ResizeImageWithBorder(ByVal Image As Image, ByVal Width As Integer, ByVal Height As Integer, ByVal BorderWidth As Integer) As Bitmap
+        Dim newImage As Bitmap = New Bitmap(Width, Height)
+        Dim graphics As Graphics = Graphics.FromImage(newImage)
+        graphics.DrawImage(Image, New Rectangle(BorderWidth, BorderWidth, Width - 2 * BorderWidth, Height - 2 * BorderWidth), 0, 0, Image.Width - 2 * BorderWidth, Image.Height - 2 * BorderWidth, GraphicsUnit.Pixel)
+        Return newImage
+    End Function
+
+
+End Class

@@ -1,0 +1,124 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class UpdateDialog
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(UpdateDialog))
+        Me.KryptonLabel1 = New ComponentFactory.Krypton.Toolkit.KryptonLabel()
+        Me.PictureBox1 = New System.Windows.Forms.PictureBox()
+        Me.DialogButtonBarPanel1 = New LORVETRO.DialogButtonBarPanel()
+        Me.Button1 = New System.Windows.Forms.Button()
+        Me.DialogTitle1 = New LORVETRO.DialogTitle()
+        Me.Button2 = New System.Windows.Forms.Button()
+        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.DialogButtonBarPanel1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'KryptonLabel1
+        '
+        Me.KryptonLabel1.Location = New System.Drawing.Point(43, 45)
+        Me.KryptonLabel1.Name = ""
+        Me.KryptonLabel1.Size = New System.Drawing.Size(440, 36)
+        Me.KryptonLabel1.TabIndex = 3
+        Me.KryptonLabel1.Values.Text = ""
+        '
+        'PictureBox1
+        '
+        Me.PictureBox1.Image = CType(resources.GetObject(""), System.Drawing.Image)
+        Me.PictureBox1.Location = New System.Drawing.Point(8, 8)
+        Me.PictureBox1.Name = ""
+        Me.PictureBox1.Size = New System.Drawing.Size(32, 32)
+        Me.PictureBox1.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
+        Me.PictureBox1.TabIndex = 1
+        Me.PictureBox1.TabStop = False
+        '
+        'DialogButtonBarPanel1
+        '
+        Me.DialogButtonBarPanel1.Controls.Add(Me.Button2)
+        Me.DialogButtonBarPanel1.Controls.Add(Me.Button1)
+        Me.DialogButtonBarPanel1.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.DialogButtonBarPanel1.Location = New System.Drawing.Point(0, 106)
+        Me.DialogButtonBarPanel1.Name = ""
+        Me.DialogButtonBarPanel1.Size = New System.Drawing.Size(494, 41)
+        Me.DialogButtonBarPanel1.TabIndex = 2
+        '
+        'Button1
+        '
+        Me.Button1.Location = New System.Drawing.Point(407, 9)
+        Me.Button1.Name = ""
+        Me.Button1.Size = New System.Drawing.Size(75, 23)
+        Me.Button1.TabIndex = 1
+        Me.Button1.Text = ""
+        Me.Button1.UseVisualStyleBackColor = True
+        '
+        'DialogTitle1
+        '
+        Me.DialogTitle1.LabelStyle = ComponentFactory.Krypton.Toolkit.LabelStyle.ItalicPanel
+        Me.DialogTitle1.Location = New System.Drawing.Point(42, 10)
+        Me.DialogTitle1.Name = ""
+        Me.DialogTitle1.Size = New System.Drawing.Size(191, 30)
+        Me.DialogTitle1.StateNormal.ShortText.Color1 = System.Drawing.Color.FromArgb(CType(CType(20, Byte), Integer), CType(CType(28, Byte), Integer), CType(CType(85, Byte), Integer))
+        Me.DialogTitle1.StateNormal.ShortText.Font = New System.Drawing.Font("", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.DialogTitle1.TabIndex = 0
+        Me.DialogTitle1.Values.Text = ""
+        '
+        'Button2
+        '
+        Me.Button2.Location = New System.Drawing.Point(326, 9)
+        Me.Button2.Name = ""
+        Me.Button2.Size = New System.Drawing.Size(75, 23)
+        Me.Button2.TabIndex = 2
+        Me.Button2.Text = ""
+        Me.Button2.UseVisualStyleBackColor = True
+        '
+        'UpdateDialog
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.BackColor = System.Drawing.Color.White
+        Me.ClientSize = New System.Drawing.Size(494, 147)
+        Me.Controls.Add(Me.KryptonLabel1)
+        Me.Controls.Add(Me.DialogButtonBarPanel1)
+        Me.Controls.Add(Me.PictureBox1)
+        Me.Controls.Add(Me.DialogTitle1)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.Icon = CType(resources.GetObject(""), System.Drawing.Icon)
+        Me.MaximizeBox = False
+        Me.MaximumSize = New System.Drawing.Size(500, 175)
+        Me.MinimizeBox = False
+        Me.MinimumSize = New System.Drawing.Size(500, 175)
+        Me.Name = ""
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = ""
+        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.DialogButtonBarPanel1.ResumeLayout(False)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents DialogTitle1 As LORVETRO.DialogTitle
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents DialogButtonBarPanel1 As LORVETRO.DialogButtonBarPanel
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents KryptonLabel1 As ComponentFactory.Krypton.Toolkit.KryptonLabel
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+End Class

@@ -1,0 +1,49 @@
+Imports System.Net
+
+Public Class UpdateDownloadDialog
+    Dim File As String
+    Dim wcl As New WebClient()
+
+    Sub New(File As String)
+        ' This call is required by the designer.
+        InitializeComponent()
+        ' Add any initialization after the InitializeComponent() call.
+        Me.File = File
+        AddHandler wcl.DownloadProgressChanged, AddressOf FTP_ProgressChanged
+        AddHandler wcl.DownloadFileCompleted, New System.ComponentModel.AsyncCompletedEventHandler(AddressOf FTP_Completed)
+    End Sub
+
+    Private Sub FTP_ProgressChanged(sender As Object, e As DownloadProgressChangedEventArgs)
+        If e.TotalBytesToReceive > 0 Then
+            Me.ProgressBar1.Value = Math.Round(100 / e.TotalBytesToReceive * e.BytesReceived, 0)
+        End If
+    End Sub
+
+    Dim Dir As String
+    Private Sub FTP_Completed(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
+        If IO.File.Exists(Dir & "Setup.exe") Then
+            Try
+                Process.Start(Dir & "Setup.exe")
+                Process.GetCurrentProcess.Kill()
+            Catch
+
+            End Try
+        End If
+        Me.Close()
+    End Sub
+
+    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        If Not System.Globalization.CultureInfo.CurrentUICulture.EnglishName.Contains("k") Then
+            Me.Text = "Ocelot Update"
+            Me.DialogTitle1.Text = "Downloading and Installing Ocelot Update"
+            Me.KryptonLabel1.Text = "Update In Progress..."
+        End If
+        Dir = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\Ocelot\InstallerDownloader." & Date.Now.ToShortDateString.Replace(" ", "") & ". " & Date.Now.ToLongTimeString.Replace(" ", "")
+        If Not IO.Directory.Exists(Dir) Then
+            IO.Directory.CreateDirectory(Dir)
+        End If
+        My.Computer.FileSystem.CurrentDirectory = Dir
+        wcl.DownloadFileAsync(New Uri(File), Dir & "Setup.exe")
+        ProgressBar1.Style = ProgressBarStyle.Blocks
+    End Sub
+End Class
