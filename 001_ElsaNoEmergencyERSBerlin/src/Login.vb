@@ -140,7 +140,7 @@ Public Class Login
                     Try
                         Dim rwcon As New Database.Connection(New Database.URL("127.0.0.1", "tracking-db.example", "<DB_PASSWORD>", "emergency"))
                         Dim rocon As New Database.Connection(New Database.URL("127.0.0.1", "192.168.140.10", "<DB_PASSWORD>", "emergency")) 'Test
-                        Dim dualConnection As New Database.DualDB(rwcon, rocon, Database.DualDB.Database.RO, "DualDB_ERS_Login", False)
+                        Dim dualConnection As New Database.DualDB(rwcon, rocon, Database.DualDB.Database.DB2, "DualDB_ERS_Login", False)
                         Dim wc As New WebClient
                         Dim mIP As String = wc.DownloadString("http://ifconfig.me/ip")
                         Dim cmd As New MySqlCommand("REPLACE INTO login_tracking (User, IP, lastseen) VALUES (@User, @IP, @Lastseen)", rwcon.GetConnection)
