@@ -1,0 +1,120 @@
+Imports System.Reflection
+Imports System.Runtime.Serialization
+Imports Launcher = ElsaNo.Emergency.ERSBerlin
+
+''' <summary>
+''' The state past the licence check (see JOBS.md): an ApplicationInformation made without its constructor,
+''' its fields filled as the constructor fills them after the check, the languages loaded with
+''' Language.LanguageFile and handed to the launcher's My.Application.AI. Plus the message pump the forms need.
+''' </summary>
+Public Module Behind
+
+    Public ReadOnly BinDir As String = AppDomain.CurrentDomain.BaseDirectory
+    Public ReadOnly LauncherExe As String = Path.Combine(BinDir, "ElsaNoEmergencyERSBerlin.exe")
+
+    Public Function MakeAI(Optional ByVal CurrentFile As String = "Main.ftl") As ApplicationInformation
+        Dim AI As ApplicationInformation = FormatterServices.GetUninitializedObject(GetType(ApplicationInformation))
+        AI.ApplicationName = "ERS Berlin"
+        AI.ApplicationVersion = New Version(1, 0, 0, 0)
+        AI.Developer = "ElsaNo"
+        AI.Year = 2012
+        AI.CurrentEXEPath = LauncherExe
+        AI.AppDataDir = Path.Combine(Path.GetTempPath(), "ersberlin-tests", "appdata")
+        Directory.CreateDirectory(AI.AppDataDir)
+        AI.Languages = New List(Of Language.LanguageFile)
+        AI.IP = ""
+        Dim LangChanged As MethodInfo = GetType(ApplicationInformation).GetMethod("LangChanged", BindingFlags.NonPublic Or BindingFlags.Instance)
+        For Each LangFile As String In Directory.GetFiles(Path.Combine(BinDir, "LANG"))
+            Dim LFF As New Language.LanguageFile(LangFile, AI)
+            AddHandler LFF.LanguageChanged, Sub() LangChanged.Invoke(AI, Nothing)
+            AI.Languages.Add(LFF)
+            If Path.GetFileName(LangFile) = CurrentFile Then AI.CurrentLanguage = LFF
+        Next
+        Launcher.My.MyProject.Application.AI = AI
+        Return AI
+    End Function
+
+    ''' <summary>Pumps the message loop until the condition holds or the time is up.</summary>
+    Public Function WaitFor(ByVal Condition As Func(Of Boolean), Optional ByVal Seconds As Double = 20) As Boolean
+        Dim Deadline As Date = Now.AddSeconds(Seconds)
+        While Now < Deadline
+            Application.DoEvents()
+            If Condition() Then Return True
+            Threading.Thread.Sleep(20)
+        End While
+        Return Condition()
+    End Function
+
+    ''' <summary>
+    ''' While a modal loop runs, acts on each newly opened form that the filter takes (a message box is a form
+    ''' under Mono); Act returns what it saw. Dispose it to stop watching.
+    ''' </summary>
+    Public Class DialogWatcher
+        Implements IDisposable
+        Private ReadOnly Timer As New Timer With {.Interval = 100}
+        Private ReadOnly Known As New HashSet(Of Form)
+        Public ReadOnly Seen As New List(Of String)
+
+        Public Sub New(ByVal Filter As Func(Of Form, Boolean), ByVal Act As Func(Of Form, String))
+            For Each F As Form In Application.OpenForms : Known.Add(F) : Next
+            AddHandler Timer.Tick,
+                Sub()
+                    For Each F As Form In Application.OpenForms.Cast(Of Form).ToList()
+                        If F.Visible AndAlso Not Known.Contains(F) AndAlso Filter(F) Then
+                            Known.Add(F)
+                            Seen.Add(Act(F))
+                        End If
+                    Next
+                End Sub
+            Timer.Start()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Timer.Dispose()
+        End Sub
+    End Class
+
+    ''' <summary>Answers message boxes by clicking the button with this text, and records their text.</summary>
+    Public Function AnswerMessageBoxes(ByVal ButtonText As String) As DialogWatcher
+        Return New DialogWatcher(Function(F) F.GetType().Name = "MessageBoxForm",
+                                 Function(F)
+                                     Dim Text As String = F.Text & "|" & CStr(F.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F))
+                                     Click(F, ButtonText)
+                                     Return Text
+                                 End Function)
+    End Function
+
+    ''' <summary>Clicks the first button of the form whose text is the given one.</summary>
+    Public Sub Click(ByVal Parent As Control, ByVal ButtonText As String)
+        For Each Child As Control In Parent.Controls
+            If TypeOf Child Is IButtonControl AndAlso Child.Text = ButtonText Then
+                CType(Child, IButtonControl).PerformClick()
+                Return
+            End If
+            Click(Child, ButtonText)
+        Next
+    End Sub
+
+    ''' <summary>The value of a private field of an object (the forms keep their state there).</summary>
+    Public Function Field(ByVal Target As Object, ByVal Name As String) As Object
+        Return Target.GetType().GetField(Name, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).GetValue(Target)
+    End Function
+
+    ''' <summary>Starts a program under Mono; its output and errors are collected in Output.</summary>
+    Public Function StartMono(ByVal Arguments As String, ByVal Output As Text.StringBuilder) As Process
+        Dim Info As New ProcessStartInfo("mono", Arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        Dim Child As New Process With {.StartInfo = Info}
+        Dim Collect As DataReceivedEventHandler = Sub(s, e)
+                                                      SyncLock Output
+                                                          Output.AppendLine(e.Data)
+                                                      End SyncLock
+                                                  End Sub
+        AddHandler Child.OutputDataReceived, Collect
+        AddHandler Child.ErrorDataReceived, Collect
+        Child.Start()
+        Child.BeginOutputReadLine()
+        Child.BeginErrorReadLine()
+        Return Child
+    End Function
+
+End Module
