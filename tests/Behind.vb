@@ -95,14 +95,18 @@ Public Module Behind
         Next
     End Sub
 
-    ''' <summary>The value of a private field of an object (the forms keep their state there).</summary>
+    ''' <summary>A non-public field or WithEvents control of an object (the forms keep their state there).</summary>
     Public Function Field(ByVal Target As Object, ByVal Name As String) As Object
-        Return Target.GetType().GetField(Name, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).GetValue(Target)
+        Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public
+        Dim Member As PropertyInfo = Target.GetType().GetProperty(Name, Flags)
+        If Member IsNot Nothing Then Return Member.GetValue(Target)
+        Return Target.GetType().GetField(Name, Flags).GetValue(Target)
     End Function
 
     ''' <summary>Starts a program under Mono; its output and errors are collected in Output.</summary>
-    Public Function StartMono(ByVal Arguments As String, ByVal Output As Text.StringBuilder) As Process
+    Public Function StartMono(ByVal Arguments As String, ByVal Output As Text.StringBuilder, Optional ByVal DataHome As String = Nothing) As Process
         Dim Info As New ProcessStartInfo("mono", Arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        If DataHome IsNot Nothing Then Info.EnvironmentVariables("XDG_DATA_HOME") = DataHome
         Dim Child As New Process With {.StartInfo = Info}
         Dim Collect As DataReceivedEventHandler = Sub(s, e)
                                                       SyncLock Output
@@ -116,5 +120,25 @@ Public Module Behind
         Child.BeginErrorReadLine()
         Return Child
     End Function
+
+    ''' <summary>Runs a scenario of Child in its own process (local application data under DataHome) and
+    ''' returns its exit code once it has ended; a process that ends itself with Kill gives 137.</summary>
+    Public Function RunChild(ByVal Arguments As String, ByVal Output As Text.StringBuilder, Optional ByVal DataHome As String = Nothing) As Integer
+        Using ChildProcess As Process = StartMono("""" & Path.Combine(BinDir, "Tests.exe") & """ " & Arguments, Output, DataHome)
+            If Not ChildProcess.WaitForExit(90000) Then ChildProcess.Kill()
+            ChildProcess.WaitForExit()
+            Return ChildProcess.ExitCode
+        End Using
+    End Function
+
+    ''' <summary>A new empty folder for one test.</summary>
+    Public Function NewFolder() As String
+        Dim Folder As String = Path.Combine(Path.GetTempPath(), "ersberlin-tests", Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Folder)
+        Return Folder
+    End Function
+
+    ''' <summary>The stand-ins' folder (stubs/start.sh).</summary>
+    Public ReadOnly StandIns As String = If(Environment.GetEnvironmentVariable("ERS_STANDINS"), "/tmp/ersberlin-standins")
 
 End Module

@@ -9,7 +9,7 @@ export DISPLAY=${DISPLAY:-:99}
 bash stubs/start.sh --services || exit 1
 export MONO_IOMAP=all http_proxy=http://127.0.0.1:18089 ERS_STANDINS=${ERS_STANDINS:-/tmp/ersberlin-standins}
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
-mono "$runner" tests/bin/Debug/net48/Tests.dll -parallel none -noshadow -nologo | tee /tmp/ersberlin-tests.log
+mono "$runner" tests/bin/Debug/net48/Tests.exe -parallel none -noshadow -nologo | tee /tmp/ersberlin-tests.log
 status=${PIPESTATUS[0]}
 summary=$(grep -E "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+" /tmp/ersberlin-tests.log | tail -1)
 total=$(sed -E 's/.*Total: ([0-9]+).*/\1/' <<< "$summary")
