@@ -74,26 +74,28 @@ Public Module Behind
         End Sub
     End Class
 
-    ''' <summary>Answers message boxes by clicking the button with this text, and records their text.</summary>
+    ''' <summary>Answers message boxes by clicking the button with this text (closing those without one),
+    ''' and records their caption and text.</summary>
     Public Function AnswerMessageBoxes(ByVal ButtonText As String) As DialogWatcher
         Return New DialogWatcher(Function(F) F.GetType().Name = "MessageBoxForm",
                                  Function(F)
                                      Dim Text As String = F.Text & "|" & CStr(F.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F))
-                                     Click(F, ButtonText)
+                                     If Not Click(F, ButtonText) Then F.Close()
                                      Return Text
                                  End Function)
     End Function
 
-    ''' <summary>Clicks the first button of the form whose text is the given one.</summary>
-    Public Sub Click(ByVal Parent As Control, ByVal ButtonText As String)
+    ''' <summary>Clicks the first button of the form whose text is the given one; False when there is none.</summary>
+    Public Function Click(ByVal Parent As Control, ByVal ButtonText As String) As Boolean
         For Each Child As Control In Parent.Controls
             If TypeOf Child Is IButtonControl AndAlso Child.Text = ButtonText Then
                 CType(Child, IButtonControl).PerformClick()
-                Return
+                Return True
             End If
-            Click(Child, ButtonText)
+            If Click(Child, ButtonText) Then Return True
         Next
-    End Sub
+        Return False
+    End Function
 
     ''' <summary>A non-public field or WithEvents control of an object (the forms keep their state there).</summary>
     Public Function Field(ByVal Target As Object, ByVal Name As String) As Object

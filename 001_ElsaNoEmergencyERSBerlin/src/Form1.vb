@@ -75,7 +75,7 @@ Public Class Form1
     End Function
     Private Sub BackgroundWorker1_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         Dim ModPath As String = My.Settings.LastEM4Path
-        Dim ERSDir As String = ModPath & "\ERS"
+        Dim ERSDir As String = ModPath & "\.ERSUpdate"
 
         Dim eSVN As New SharpSvn.SvnClient
         eSVN.Authentication.DefaultCredentials = New System.Net.NetworkCredential("USERNAME", "PASSWORD")
@@ -86,7 +86,7 @@ Public Class Form1
             Try
                 CurrentRevision = Convert.ToInt16(WebC.DownloadString(RevisionURL))
                 If Directory.Exists(ERSDir) Then
-                    If File.Exists(ERSDir & "\.svn") Then
+                    If Directory.Exists(ERSDir & "\.svn") Then
                         If CheckOK = True Then
                             Dim ModData = IOFunctions.CountFilesInDirectory(ERSDir, True)
                             Dim AllOk = False
@@ -364,7 +364,7 @@ Public Class Form1
             'Daten Aktuallisieren.
             If My.Settings.LastCheck = New DateTime(2010, 12, 1) Then
                 Dim ModPath As String = My.Settings.LastEM4Path
-                Dim ERSDir As String = ModPath & "\ERS"
+                Dim ERSDir As String = ModPath & "\.ERSUpdate"
 
                 Dim ModData = IOFunctions.CountFilesInDirectory(ERSDir, True)
                 My.Settings.LastCheck = (Now)

@@ -82,15 +82,15 @@ Public Class Install
         Args.ThrowOnWarning = True
         AddHandler Args.Notify, AddressOf CheckOutNotify
         Dim Dir As String = My.Settings.LastEM4Path
-        If Not IO.Directory.Exists(Dir & "\Update") Then
+        If Not IO.Directory.Exists(Dir & "\.ERSUpdate") Then
             Try
-                IO.Directory.CreateDirectory(Dir & "\Update")
+                IO.Directory.CreateDirectory(Dir & "\.ERSUpdate")
             Catch err As Exception
                 BackgroundWorker1.ReportProgress(99)
             End Try
         End If
         Try
-            client.CheckOut(New SvnUriTarget("http://svn.mod-updates.example/svn/languages"), Dir & "\Update", Args)
+            client.CheckOut(New SvnUriTarget("http://svn.mod-updates.example/svn/languages"), Dir & "\.ERSUpdate", Args)
         Catch err As Exception
             If DebugMode = True Then IO.File.WriteAllText("Main_Error.txt", err.Message & vbNewLine & err.StackTrace)
         End Try
@@ -138,7 +138,7 @@ Public Class Install
             End If
         Else
             Dim Dir As String = My.Settings.LastEM4Path
-            Dim NewFileCount1 As Long = IOFunctions.CountFilesInDirectory(Dir & "\Update", True)
+            Dim NewFileCount1 As Long = IOFunctions.CountFilesInDirectory(Dir & "\.ERSUpdate", True)
             My.Settings.LastCheck = Now
             My.Settings.LastFileCount = NewFileCount1
             My.Settings.Save()

@@ -165,9 +165,10 @@ Public Class SvnClient
         Return True
     End Function
 
-    ''' <summary>Checks the target out into the folder (or updates the working copy there), notifying each item.</summary>
+    ''' <summary>Checks the target out into the folder (or updates the working copy there), notifying each item.
+    ''' The caller's Windows path separators become this platform's.</summary>
     Public Function CheckOut(Target As SvnUriTarget, Path As String, Args As SvnCheckOutArgs) As Boolean
-        Run(Args, "checkout", Target.TargetName, Path)
+        Run(Args, "checkout", Target.TargetName, Path.Replace("\"c, IO.Path.DirectorySeparatorChar))
         Return True
     End Function
 
