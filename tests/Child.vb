@@ -47,6 +47,15 @@ Public Module Child
             Case "exceptiondownload"
                 Dim Dialog As New ExceptionDownload(Args(1))
                 Dialog.ShowDialog()
+            Case "leitstelle"
+                ElsaNo.Emergency.ERSBerlin.My.MySettings.Default.LastEM4Path = Args(1)
+                Dim SignIn As New ElsaNo.Emergency.ERSBerlin.Login
+                AddHandler SignIn.Shown, Sub()
+                                             Field(SignIn, "KryptonTextBox1").Text = "tester"
+                                             Field(SignIn, "KryptonTextBox2").Text = "secret"
+                                             Field(SignIn, "KryptonButton2").PerformClick()
+                                         End Sub
+                Application.Run(SignIn)
         End Select
         Console.WriteLine("returned")
     End Sub

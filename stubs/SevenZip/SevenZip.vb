@@ -97,7 +97,7 @@ Public Class SevenZipExtractor
             Else
                 IO.Directory.CreateDirectory(Path.GetDirectoryName(Target))
                 Using Source As Stream = Entry.OpenEntryStream(), Destination As FileStream = File.Create(Target)
-                    Source.CopyTo(Destination)
+                    If Source IsNot Nothing Then Source.CopyTo(Destination) 'an empty file has no stream
                 End Using
             End If
             Dim Percent As Byte = CByte((Number + 1) * 100 \ Indexes.Length)
