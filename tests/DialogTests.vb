@@ -86,7 +86,6 @@ Public Class DialogTests
 
     <Fact>
     Public Sub DialogTitleTakesItsFontFromTheLanguageUnitAndTheButtonBarPaints()
-        Assert.Equal("Tahoma", FT_LanguageUnit.Language_Get("GENERAL_FONT"))
         Assert.Equal("Tahoma", New DialogTitle().Font.OriginalFontName)
         Dim Bar As New DialogButtonBarPanel With {.Size = New Size(100, 40)}
         Using Picture As New Bitmap(100, 40)

@@ -51,6 +51,25 @@ Public Class LauncherLocalTests
     End Sub
 
     <Fact>
+    Public Sub ClosingTheStartDialogEarlyAsksFirst()
+        MakeAI()
+        Dim Dialog As New Launcher.Start(True)
+        Dim Closing As MethodInfo = GetType(Launcher.Start).GetMethod("Start_FormClosing", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Using Answers As DialogWatcher = AnswerMessageBoxes("No")
+            Dim Early As New FormClosingEventArgs(CloseReason.UserClosing, False)
+            Closing.Invoke(Dialog, {Nothing, Early})
+            Assert.True(Early.Cancel)
+            Assert.Equal("Abbrechen|Soll der Start wirklich abgebrochen werden?", Answers.Seen.Single())
+        End Using
+        Using Answers As DialogWatcher = AnswerMessageBoxes("Yes")
+            Dim Early As New FormClosingEventArgs(CloseReason.UserClosing, False)
+            Closing.Invoke(Dialog, {Nothing, Early})
+            Assert.False(Early.Cancel)
+            Assert.Equal(DialogResult.Cancel, Dialog.DialogResult)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SettingsSaveTheCheckChoiceOnlyAfterAChange()
         MakeAI()
         Settings.CheckEveryStart = False
