@@ -140,6 +140,16 @@ Public Module Behind
         Return Folder
     End Function
 
+    ''' <summary>Waits for the game stand-in's record in the game folder and returns it (name and arguments),
+    ''' removing the record for the next start.</summary>
+    Public Function GameStart(ByVal Game As String) As String
+        Dim Record As String = Path.Combine(Game, "started.txt")
+        Assert.True(WaitFor(Function() File.Exists(Record)))
+        Dim Started As String = File.ReadAllText(Record).Trim()
+        File.Delete(Record)
+        Return Started
+    End Function
+
     ''' <summary>The stand-ins' folder (stubs/start.sh).</summary>
     Public ReadOnly StandIns As String = If(Environment.GetEnvironmentVariable("ERS_STANDINS"), "/tmp/ersberlin-standins")
 

@@ -39,15 +39,12 @@ Public Class LauncherLocalTests
         Assert.Equal("mod", File.ReadAllText(Path.Combine(Game, "Data", "units.txt")))
         Assert.Equal("original", File.ReadAllText(Path.Combine(Game, ".ERSUpdateBackup", "Data", "units.txt")))
         Assert.False(Directory.Exists(Path.Combine(Game, ".svn")))
-        Assert.True(WaitFor(Function() File.Exists(Path.Combine(Game, "started.txt"))))
-        Assert.Equal("ERS.exe SP", File.ReadAllText(Path.Combine(Game, "started.txt")).Trim())
-        File.Delete(Path.Combine(Game, "started.txt"))
+        Assert.Equal("ERS.exe SP", GameStart(Game))
         Field(Main, "KryptonRadioButton2").Checked = True
         Press(Main, "KryptonButton2")
         Assert.Equal("original", File.ReadAllText(Path.Combine(Game, "Data", "units.txt")))
         Assert.False(Directory.Exists(Path.Combine(Game, ".ERSUpdateBackup")))
-        Assert.True(WaitFor(Function() File.Exists(Path.Combine(Game, "started.txt"))))
-        Assert.Equal("ERS.exe", File.ReadAllText(Path.Combine(Game, "started.txt")).Trim())
+        Assert.Equal("ERS.exe", GameStart(Game))
     End Sub
 
     <Fact>

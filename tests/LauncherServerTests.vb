@@ -89,8 +89,7 @@ Public Class LauncherServerTests
         File.Copy(Path.Combine(StandIns, "game", "ERSLeitstelle.exe"), Path.Combine(Game, "ERSLeitstelle.exe"))
         Assert.Equal(137, RunChild("leitstelle """ & Game & """ --leitstelle", New StringBuilder))
         Assert.Equal("mod", File.ReadAllText(Path.Combine(Game, "Data", "units.txt")))
-        Assert.True(WaitFor(Function() File.Exists(Path.Combine(Game, "started.txt"))))
-        Assert.Equal("ERSLeitstelle.exe --normal-graphic", File.ReadAllText(Path.Combine(Game, "started.txt")).Trim())
+        Assert.Equal("ERSLeitstelle.exe --normal-graphic", GameStart(Game))
     End Sub
 
     <Fact>
@@ -159,8 +158,7 @@ Public Class LauncherServerTests
         Assert.True(File.Exists(Path.Combine(Game, ".ERSUpdate", "Vehicles", "list.txt")))
         LauncherLocalTests.Press(Main, "KryptonButton2")
         Assert.Equal("HLF 20", File.ReadAllLines(Path.Combine(Game, "Vehicles", "list.txt"))(0))
-        Assert.True(WaitFor(Function() File.Exists(Path.Combine(Game, "started.txt"))))
-        Assert.Equal("ERS.exe SP", File.ReadAllText(Path.Combine(Game, "started.txt")).Trim())
+        Assert.Equal("ERS.exe SP", GameStart(Game))
         Main.Close()
         Main = ShowStatus(Game)
         Assert.Equal(Launcher.Form1.ERSStatus.CurrentVersion, Field(Main, "CurrentERSStatus"))
