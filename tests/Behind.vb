@@ -31,6 +31,7 @@ Public Module Behind
             If Path.GetFileName(LangFile) = CurrentFile Then AI.CurrentLanguage = LFF
         Next
         Launcher.My.MyProject.Application.AI = AI
+        Control.CheckForIllegalCrossThreadCalls = False 'a test of the workers sets it: then a control touched from one throws
         Return AI
     End Function
 

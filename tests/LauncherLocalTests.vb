@@ -32,6 +32,7 @@ Public Class LauncherLocalTests
     <Fact>
     Public Sub StartWithTheModMergesAndStartsTheGameAndWithoutItRestores()
         MakeAI()
+        Control.CheckForIllegalCrossThreadCalls = True
         Dim Game As String = MakeGame()
         Dim Main As New Launcher.Form1
         SetStatus(Main, Launcher.Form1.ERSStatus.CurrentVersion)
@@ -45,6 +46,26 @@ Public Class LauncherLocalTests
         Assert.Equal("original", File.ReadAllText(Path.Combine(Game, "Data", "units.txt")))
         Assert.False(Directory.Exists(Path.Combine(Game, ".ERSUpdateBackup")))
         Assert.Equal("ERS.exe", GameStart(Game))
+    End Sub
+
+    <Fact>
+    Public Sub StartDialogThatCannotCopyOrRestoreSaysSoAndEndsWithoutOK()
+        MakeAI()
+        Control.CheckForIllegalCrossThreadCalls = True
+        Dim Game As String = MakeGame()
+        Directory.Delete(Path.Combine(Game, "Data"), True)
+        File.WriteAllText(Path.Combine(Game, "Data"), "a file in the way")
+        Directory.CreateDirectory(Path.Combine(Game, ".ERSUpdateBackup", "Data"))
+        File.WriteAllText(Path.Combine(Game, ".ERSUpdateBackup", "Data", "units.txt"), "original")
+        For Each WithMod As Boolean In {True, False}
+            Using Answers As DialogWatcher = AnswerMessageBoxes("OK")
+                Dim Dialog As New Launcher.Start(WithMod)
+                Dialog.Show()
+                Assert.True(WaitFor(Function() Not Dialog.Visible))
+                Assert.Equal(DialogResult.Abort, Dialog.DialogResult)
+                Assert.Equal("Spiel wird vorbereitet|Die Dateien konnten nicht kopiert werden.", Answers.Seen.Single())
+            End Using
+        Next
     End Sub
 
     <Fact>

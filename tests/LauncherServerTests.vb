@@ -124,6 +124,7 @@ Public Class LauncherServerTests
     <Fact>
     Public Sub OlderModIsUpdatedFromTheRepositoryAndThenStarted()
         MakeAI()
+        Control.CheckForIllegalCrossThreadCalls = True
         Dim Game As String = LauncherLocalTests.MakeGame()
         Directory.Delete(Path.Combine(Game, ".ERSUpdate"), True)
         Svn("checkout -q -r 1 " & Repository & " " & Path.Combine(Game, ".ERSUpdate"))
@@ -168,6 +169,79 @@ Public Class LauncherServerTests
         Main = ShowStatus(Game, SVNUrl:="")
         Assert.Equal(Launcher.Form1.ERSStatus.CurrentVersion, Field(Main, "CurrentERSStatus"))
         Main.Close()
+    End Sub
+
+    <Fact>
+    Public Sub StatusListsChangedFilesOnlyAndEndsWhenTheStoredRevisionIsNewer()
+        MakeAI()
+        Dim Tree As String = NewFolder(), Store As String = NewFolder()
+        File.WriteAllText(Path.Combine(Tree, "readme.txt"), "top")
+        Directory.CreateDirectory(Path.Combine(Tree, "Data", "Sub"))
+        File.WriteAllText(Path.Combine(Tree, "Data", "Sub", "deep.txt"), "deep")
+        Process.Start("svnadmin", "create " & Store).WaitForExit()
+        Svn("import -q -m tree " & Tree & " file://" & Store)
+        Dim Game As String = LauncherLocalTests.MakeGame()
+        Directory.Delete(Path.Combine(Game, ".ERSUpdate"), True)
+        Svn("checkout -q file://" & Store & " " & Path.Combine(Game, ".ERSUpdate"))
+        File.WriteAllText(Path.Combine(Game, ".ERSUpdate", "readme.txt"), "changed")
+        Settings.CheckEveryStart = True
+        For Each Stored As Integer In {3, 5}
+            Settings.LastRevision = Stored
+            Dim Main As Launcher.Form1 = ShowStatus(Game, "file://" & Store)
+            Assert.Equal(Launcher.Form1.ERSStatus.OlderVersion, Field(Main, "CurrentERSStatus"))
+            Assert.Equal({"readme.txt"}, Field(Main, "UpdateInfo").Files)
+            Main.Close()
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub FirstInstallReportsAFailedDownloadAndFinishesWithoutTheHitCounter()
+        Dim AI As ApplicationInformation = MakeAI()
+        Dim Game As String = NewFolder()
+        Settings.LastEM4Path = Game
+        Dim Archive As String = Path.Combine(StandIns, "www", "updates.example", "files", "ERSBerlin.7z")
+        Dim Info As New Launcher.UpdateInfo With {.SizeTotal = New FileInfo(Archive).Length, .Files = New List(Of String)}
+        File.Delete(Path.Combine(AI.AppDataDir, "1.7z"))
+        For Each Download As String In {Archive & ".missing", Archive}
+            Dim Dialog As New Launcher.FirstInstall(Info, "1", "mirror", New Uri(Download).AbsoluteUri, "http://updates.example/files/banner.png", "", False)
+            Dim Proxy As IWebProxy = WebRequest.DefaultWebProxy
+            WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:9") 'the hit counter cannot be reached
+            Try
+                Using Ended As New DialogWatcher(Function(F) F Is Dialog AndAlso Field(F, "KryptonButton1").Text = "Close",
+                                                 Function(F)
+                                                     Field(F, "KryptonButton1").PerformClick()
+                                                     Return Field(F, "KryptonLabel3").Text
+                                                 End Function)
+                    Dim Result As DialogResult = Dialog.ShowDialog()
+                    Assert.Equal(If(Download = Archive, "Installation abgeschlossen.", "Der Download ist fehlgeschlagen."), Ended.Seen.Single())
+                    Assert.Equal(If(Download = Archive, DialogResult.OK, DialogResult.Cancel), Result)
+                End Using
+            Finally
+                WebRequest.DefaultWebProxy = Proxy
+            End Try
+            Assert.Equal(Download = Archive, File.Exists(Path.Combine(Game, ".ERSUpdate", "Data", "units.txt")))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub UpdateThatCannotCreateOrCheckOutShowsTheErrorAndEnds()
+        MakeAI()
+        Dim Game As String = LauncherLocalTests.MakeGame()
+        Dim Broken As String = NewFolder()
+        File.WriteAllText(Path.Combine(Broken, ".ERSUpdate"), "a file in the way")
+        For Each Folder As String In {Broken, Game}
+            Settings.LastEM4Path = Folder
+            Using Answers As DialogWatcher = AnswerMessageBoxes("OK"),
+                  Ended As New DialogWatcher(Function(F) TypeOf F Is Launcher.Install AndAlso Field(F, "KryptonLabel3").Text = "Abgebrochen.",
+                                             Function(F)
+                                                 Field(F, "KryptonButton1").PerformClick()
+                                                 Return F.Text
+                                             End Function)
+                Dim Dialog As New Launcher.Install(New Launcher.UpdateInfo With {.Files = New List(Of String) From {"Data/units.txt"}}, "", False)
+                Assert.Equal(DialogResult.Abort, Dialog.ShowDialog())
+                Assert.Equal("Verbindungsfehler|Das Update konnte nicht geladen werden.", Answers.Seen.Single())
+            End Using
+        Next
     End Sub
 
     <Fact>

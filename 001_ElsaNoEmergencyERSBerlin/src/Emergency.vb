@@ -42,8 +42,10 @@ Public Class Emergency
                 Dim DisplayName As String
                 Dim UninsPath As String
                 Try
-                    DisplayName = Registry.LocalMachine.OpenSubKey(("Software\Microsoft\Windows\CurrentVersion\Uninstall\") & SubKey).GetValue("DisplayName")
-                    UninsPath = Registry.LocalMachine.OpenSubKey(("Software\Microsoft\Windows\CurrentVersion\Uninstall\") & SubKey).GetValue("UninstallString")
+                    Using Key As RegistryKey = Registry.LocalMachine.OpenSubKey(("Software\Microsoft\Windows\CurrentVersion\Uninstall\") & SubKey)
+                        DisplayName = Key.GetValue("DisplayName")
+                        UninsPath = Key.GetValue("UninstallString")
+                    End Using
                     If DisplayName = ("Stars 4") Then
                         R = UninsPath
                     ElseIf DisplayName = ("Emergency %show_version%") Then
@@ -66,8 +68,10 @@ Public Class Emergency
                 Dim DisplayName As String
                 Dim UninsPath As String
                 Try
-                    DisplayName = Registry.LocalMachine.OpenSubKey(("SOFTWARE\Wow6432Node\Microsoft\Windows\CurrentVersion\Uninstall\") & SubKey).GetValue("DisplayName")
-                    UninsPath = Registry.LocalMachine.OpenSubKey(("SOFTWARE\Wow6432Node\Microsoft\Windows\CurrentVersion\Uninstall\") & SubKey).GetValue("UninstallString")
+                    Using Key As RegistryKey = Registry.LocalMachine.OpenSubKey(("SOFTWARE\Wow6432Node\Microsoft\Windows\CurrentVersion\Uninstall\") & SubKey)
+                        DisplayName = Key.GetValue("DisplayName")
+                        UninsPath = Key.GetValue("UninstallString")
+                    End Using
                     If DisplayName = ("Stars 4") Then
                         r = UninsPath
                     ElseIf DisplayName = ("Emergency %show_version%") Then

@@ -55,6 +55,7 @@ Public Class FirstInstall
     End Sub
 
     Private Sub FirstInstall_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+        wcl.CancelAsync()
         DialogResult = DR
     End Sub
 
@@ -70,7 +71,13 @@ Public Class FirstInstall
 
 
     Private Sub FTP_Completed(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
+        If e.Cancelled Then Exit Sub
         KryptonLabel2.Hide()
+        If e.Error IsNot Nothing Then
+            KryptonLabel3.Text = My.Application.AI.CurrentLanguage.GetValue("UI", "DLError")
+            KryptonButton1.Text = "Close"
+            Exit Sub
+        End If
         Dim EM4Path As String = My.Settings.LastEM4Path
         Dim TargetPath As String = EM4Path + "\"
         If Not Directory.Exists(TargetPath) Then
@@ -85,27 +92,30 @@ Public Class FirstInstall
                 EntryIndexes.Add(Entry.Index)
             End If
         Next
-        Extractor.BeginExtractFiles(TargetPath, EntryIndexes.ToArray())
         AddHandler Extractor.Extracting, AddressOf SevenZip_ProgressChanged
         AddHandler Extractor.ExtractionFinished, AddressOf SevenZip_Finished
+        Extractor.BeginExtractFiles(TargetPath, EntryIndexes.ToArray())
         Dim Encoding As New System.Text.UTF8Encoding()
         Dim request As HttpWebRequest
         Dim response As HttpWebResponse = Nothing
 
-        request = WebRequest.Create("http://www.downloads.example/emergency/inc/ws_hitupdate.php?ids=" & ServerID)
-        request.Method = "GET"
-        request.ContentType = "application/x-www-form-urlencoded"
-        request.ContentLength = 0
-        request.Timeout = 5000
+        Try
+            request = WebRequest.Create("http://www.downloads.example/emergency/inc/ws_hitupdate.php?ids=" & ServerID)
+            request.Method = "GET"
+            request.ContentType = "application/x-www-form-urlencoded"
+            request.ContentLength = 0
+            request.Timeout = 5000
 
-        response = request.GetResponse()
-        Dim responseStream As Stream = response.GetResponseStream()
-        Dim responseReader As New StreamReader(responseStream, System.Text.Encoding.[Default])
-        Dim responseData As String = responseReader.ReadToEnd()
+            response = request.GetResponse()
+            Dim responseStream As Stream = response.GetResponseStream()
+            Dim responseReader As New StreamReader(responseStream, System.Text.Encoding.[Default])
+            Dim responseData As String = responseReader.ReadToEnd()
 
-        responseReader.Close()
-        responseStream.Close()
-        response.Close()
+            responseReader.Close()
+            responseStream.Close()
+            response.Close()
+        Catch
+        End Try
     End Sub
 
     Private Shared Function IsInsideFolder(Root As String, EntryName As String) As Boolean
@@ -127,6 +137,7 @@ Public Class FirstInstall
     End Sub
 
     Private Sub SevenZip_Finished(sender As Object, e As System.EventArgs)
+        CType(sender, SevenZipExtractor).Dispose()
         KryptonLabel3.Text = My.Application.AI.CurrentLanguage.GetValue("UI", "Finished")
         ProgressBar1.Value = 100
         DR = Windows.Forms.DialogResult.OK

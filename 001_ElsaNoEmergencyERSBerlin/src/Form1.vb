@@ -84,7 +84,7 @@ Public Class Form1
         If CheckOK = True Then
             Dim WebC As New WebClient
             Try
-                CurrentRevision = Convert.ToInt16(WebC.DownloadString(RevisionURL))
+                CurrentRevision = Convert.ToInt64(WebC.DownloadString(RevisionURL))
                 If Directory.Exists(ERSDir) Then
                     If Directory.Exists(ERSDir & "\.svn") Then
                         If CheckOK = True Then
@@ -244,7 +244,7 @@ Public Class Form1
     End Sub
 
     Private Function LoadAllData(ByVal ModPath As String) As UpdateInfo
-        KryptonLabel1.Text = CountDLSize
+        KryptonLabel1.Invoke(Sub() KryptonLabel1.Text = CountDLSize)
         Dim Files As New List(Of String)
         Dim Size As Long = 0
         Try
@@ -254,13 +254,13 @@ Public Class Form1
             p = New SharpSvn.SvnListArgs
             p.Depth = SvnDepth.Infinity
             p.RetrieveLocks = False
-            p.RetrieveEntries = SvnDirEntryItems.Size
+            p.RetrieveEntries = SvnDirEntryItems.Size Or SvnDirEntryItems.Kind
 
             Dim c As Collection(Of SharpSvn.SvnListEventArgs)
             c = New Collection(Of SharpSvn.SvnListEventArgs)
             Dim lBool As Boolean = eSVN.GetList(New SharpSvn.SvnUriTarget(SVNUrl), p, c)
             For Each item In c
-                If item.Path.Contains("/") Then
+                If item.Entry.NodeKind = SvnNodeKind.File Then
                     If File.Exists(ModPath & "\" & item.Path) Then
                         Dim fi As New IO.FileInfo(ModPath & "\" & item.Path)
                         If Not fi.Length = item.Entry.FileSize Then
@@ -281,7 +281,7 @@ Public Class Form1
             End If
             Dim loopCount As Long = RC
             Dim out = ""
-            While Not loopCount = OC
+            While loopCount > OC
                 Try
                     Dim logItems = New Collection(Of SvnLogEventArgs)
                     Dim logArgs = New SvnLogArgs
@@ -300,6 +300,7 @@ Public Class Form1
                 loopCount -= 1
             End While
 
+            eSVN.Dispose()
             Dim UpdateData As New UpdateInfo
             UpdateData.Files = Files
             UpdateData.SizeTotal = Size

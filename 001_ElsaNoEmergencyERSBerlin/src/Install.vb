@@ -41,6 +41,7 @@ Public Class Install
             If Not MessageBox.Show(My.Application.AI.CurrentLanguage.GetValue("Install", "ConfirmAbortTxt"), My.Application.AI.CurrentLanguage.GetValue("Install", "ConfirmAbortTitle"), MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                 e.Cancel = True
             Else
+                BackgroundWorker1.CancelAsync()
                 Me.DialogResult = Windows.Forms.DialogResult.Cancel
             End If
         Else
@@ -81,19 +82,24 @@ Public Class Install
         Args.ThrowOnError = True
         Args.ThrowOnWarning = True
         AddHandler Args.Notify, AddressOf CheckOutNotify
+        AddHandler Args.Cancel, Sub(s, c) c.Cancel = BackgroundWorker1.CancellationPending
         Dim Dir As String = My.Settings.LastEM4Path
         If Not IO.Directory.Exists(Dir & "\.ERSUpdate") Then
             Try
                 IO.Directory.CreateDirectory(Dir & "\.ERSUpdate")
             Catch err As Exception
                 BackgroundWorker1.ReportProgress(99)
+                Exit Sub
             End Try
         End If
         Try
             client.CheckOut(New SvnUriTarget("http://svn.mod-updates.example/svn/languages"), Dir & "\.ERSUpdate", Args)
         Catch err As Exception
             If DebugMode = True Then IO.File.WriteAllText("Main_Error.txt", err.Message & vbNewLine & err.StackTrace)
+            If Not BackgroundWorker1.CancellationPending Then BackgroundWorker1.ReportProgress(99)
+            Exit Sub
         End Try
+        client.Dispose()
 
         BackgroundWorker1.ReportProgress(100)
     End Sub
@@ -116,13 +122,15 @@ Public Class Install
         If CurFileIndex + 1 > UI.Files.Count Then
             CurFileIndex = UI.Files.Count - 1
         End If
-        ProgressBar1.Value = Math.Round(100 / UI.Files.Count * CurFileIndex, 0)
-        KryptonLabel3.Text = DownloadText.Replace("%1", ProgressBar1.Value.ToString)
-        If Loaded = True Then
-            If TaskbarManager.IsPlatformSupported Then
-                TBM.SetProgressValue(ProgressBar1.Value, 100) ' Update Progressbar
+        ProgressBar1.Invoke(Sub()
+            ProgressBar1.Value = Math.Round(100 / UI.Files.Count * CurFileIndex, 0)
+            KryptonLabel3.Text = DownloadText.Replace("%1", ProgressBar1.Value.ToString)
+            If Loaded = True Then
+                If TaskbarManager.IsPlatformSupported Then
+                    TBM.SetProgressValue(ProgressBar1.Value, 100) ' Update Progressbar
+                End If
             End If
-        End If
+        End Sub)
     End Sub
 
     Private Sub BackgroundWorker1_ProgressChanged(sender As Object, e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundWorker1.ProgressChanged

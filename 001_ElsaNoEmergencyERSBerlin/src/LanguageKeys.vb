@@ -8,6 +8,7 @@ End Class
 Public Class kt
     Public Const Status As String = "Status"
     Public Const CloseCancel As String = "CloseCancel"
+    Public Const CopyError As String = "CopyError"
 End Class
 
 Public Class bt

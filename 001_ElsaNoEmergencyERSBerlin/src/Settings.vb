@@ -47,6 +47,7 @@ Public Class Settings
                 SevenZipBase.SetLibraryPath(Path.GetDirectoryName(My.Application.AI.CurrentEXEPath) & My.Resources.StringBox._17190)
                 Dim Extractor As New SevenZipExtractor(Path.GetDirectoryName(My.Application.AI.CurrentEXEPath) & My.Resources.StringBox._16255)
                 Extractor.ExtractArchive(My.Settings.LastEM4Path & My.Resources.StringBox._16258)
+                Extractor.Dispose()
                 If Directory.Exists(My.Settings.LastEM4Path & My.Resources.StringBox._16706) = True Then
                     Directory.Delete(My.Settings.LastEM4Path & My.Resources.StringBox._16704, True)
                 End If

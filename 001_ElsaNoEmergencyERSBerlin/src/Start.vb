@@ -5,6 +5,7 @@ Public Class Start
 
     Private vERS As Boolean = False
     Private IsFinished As Boolean = False
+    Private IsAbort As Boolean = False
 
     Sub LoadLanguage()
         Me.Text = My.Application.AI.CurrentLanguage.GetValue(en.Starter, en.Application)
@@ -29,6 +30,8 @@ Public Class Start
             Else
                 Me.DialogResult = Windows.Forms.DialogResult.Cancel
             End If
+        ElseIf IsAbort Then
+            Me.DialogResult = Windows.Forms.DialogResult.Abort
         Else
             Me.DialogResult = Windows.Forms.DialogResult.OK
         End If
@@ -70,7 +73,7 @@ Public Class Start
                             make = 100
                         End If
 
-                        Me.ProgressBar1.Value = make
+                        Me.ProgressBar1.Invoke(Sub() Me.ProgressBar1.Value = make)
                         l = l + 1
                     End If
                 Next
@@ -78,6 +81,8 @@ Public Class Start
                 If My.Application.DebugMode Then
                     File.WriteAllText("error.log", ex.Message & vbNewLine & vbNewLine & ex.StackTrace)
                 End If
+                Me.BackgroundWorker1.ReportProgress(99, ex)
+                Exit Sub
             End Try
 
             Me.BackgroundWorker1.ReportProgress(100)
@@ -94,7 +99,7 @@ Public Class Start
                         If brrg > 100 Then
                             brrg = 100
                         End If
-                        Me.ProgressBar1.Value = brrg
+                        Me.ProgressBar1.Invoke(Sub() Me.ProgressBar1.Value = brrg)
                         l = l + 1
                     Next
                 End If
@@ -102,12 +107,12 @@ Public Class Start
                 If Directory.Exists(My.Settings.LastEM4Path & "\.ERSUpdateBackup\") Then
                     Directory.Delete(My.Settings.LastEM4Path & "\.ERSUpdateBackup\", True)
                 End If
-                IsFinished = True
-                Me.Close()
+                Me.BackgroundWorker1.ReportProgress(100)
             Catch ex As Exception
                 If My.Application.DebugMode Then
                     File.WriteAllText("error.log", ex.Message & vbNewLine & vbNewLine & ex.StackTrace)
                 End If
+                Me.BackgroundWorker1.ReportProgress(99, ex)
             End Try
 
         End If
@@ -128,6 +133,11 @@ Public Class Start
     Private Sub BackgroundWorker1_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundWorker1.ProgressChanged
         If e.ProgressPercentage = 100 Then
             IsFinished = True
+            Me.Close()
+        ElseIf e.ProgressPercentage = 99 Then
+            MessageBox.Show(My.Application.AI.CurrentLanguage.GetValue(en.Starter, kt.CopyError), My.Application.AI.CurrentLanguage.GetValue(en.Starter, en.Application), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            IsFinished = True
+            IsAbort = True
             Me.Close()
         End If
     End Sub

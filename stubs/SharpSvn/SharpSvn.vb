@@ -79,10 +79,23 @@ Public Class SvnClientArgs
     Public Property ThrowOnWarning As Boolean
     Public Property ThrowOnCancel As Boolean = True
     Public Event Notify As EventHandler(Of SvnNotifyEventArgs)
+    Public Event Cancel As EventHandler(Of SvnCancelEventArgs)
 
     Friend Sub OnNotify(e As SvnNotifyEventArgs)
         RaiseEvent Notify(Me, e)
     End Sub
+
+    Friend Function OnCancel() As Boolean
+        Dim e As New SvnCancelEventArgs
+        RaiseEvent Cancel(Me, e)
+        Return e.Cancel
+    End Function
+End Class
+
+Public Class SvnCancelEventArgs
+    Inherits EventArgs
+
+    Public Property Cancel As Boolean
 End Class
 
 Public Class SvnListArgs
@@ -172,7 +185,8 @@ Public Class SvnClient
         Return True
     End Function
 
-    ''' <summary>Runs svn; with Args given, each line that names an item raises Args.Notify as it comes.</summary>
+    ''' <summary>Runs svn; with Args given, each line that names an item raises Args.Notify as it comes, and
+    ''' Args.Cancel is asked first: a cancel interrupts svn (as Ctrl+C does, so it releases its working copy).</summary>
     Private Function Run(Args As SvnClientArgs, ParamArray Arguments() As String) As String
         Dim Info As New ProcessStartInfo("svn")
         Info.UseShellExecute = False
@@ -189,6 +203,11 @@ Public Class SvnClient
             Dim Line As String = Svn.StandardOutput.ReadLine()
             While Line IsNot Nothing
                 Output.AppendLine(Line)
+                If Args IsNot Nothing AndAlso Args.OnCancel() Then
+                    Process.Start("kill", "-INT " & Svn.Id).WaitForExit()
+                    Svn.WaitForExit()
+                    Throw New SvnException("The operation was cancelled.")
+                End If
                 If Args IsNot Nothing Then Notify(Args, Line)
                 Line = Svn.StandardOutput.ReadLine()
             End While

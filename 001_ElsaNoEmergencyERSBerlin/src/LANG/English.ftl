@@ -37,7 +37,7 @@
       <NoCodecErrorTitle>No files</NoCodecErrorTitle>
       <ErrorLinkOpenTxt>The link could not be opened.</ErrorLinkOpenTxt>
       <ErrorLinkOpenTitle>Error</ErrorLinkOpenTitle>
-      <ConnectionErrorTxt>The update folder could not be created.</ConnectionErrorTxt>
+      <ConnectionErrorTxt>The update could not be loaded.</ConnectionErrorTxt>
       <ConnectionErrorTitle>Connection error</ConnectionErrorTitle>
       <FinProgTxt>Cancelled.</FinProgTxt>
       <SuccessTxt>The update has been installed.</SuccessTxt>
@@ -49,12 +49,14 @@
       <Add>Advertisement</Add>
       <Abort>Abort</Abort>
       <Finished>Installation finished.</Finished>
+      <DLError>The download failed.</DLError>
     </Category>
     <Category name="Starter">
       <Application>Preparing the game</Application>
       <Status>Copying files...</Status>
       <Cancel>Cancel</Cancel>
       <CloseCancel>Do you really want to cancel the start?</CloseCancel>
+      <CopyError>The files could not be copied.</CopyError>
     </Category>
     <Category name="_16245">
       <_16249>Settings</_16249>

@@ -37,7 +37,7 @@
       <NoCodecErrorTitle>Keine Dateien</NoCodecErrorTitle>
       <ErrorLinkOpenTxt>Der Link konnte nicht geöffnet werden.</ErrorLinkOpenTxt>
       <ErrorLinkOpenTitle>Fehler</ErrorLinkOpenTitle>
-      <ConnectionErrorTxt>Der Update-Ordner konnte nicht angelegt werden.</ConnectionErrorTxt>
+      <ConnectionErrorTxt>Das Update konnte nicht geladen werden.</ConnectionErrorTxt>
       <ConnectionErrorTitle>Verbindungsfehler</ConnectionErrorTitle>
       <FinProgTxt>Abgebrochen.</FinProgTxt>
       <SuccessTxt>Das Update wurde installiert.</SuccessTxt>
@@ -49,12 +49,14 @@
       <Add>Werbung</Add>
       <Abort>Abbrechen</Abort>
       <Finished>Installation abgeschlossen.</Finished>
+      <DLError>Der Download ist fehlgeschlagen.</DLError>
     </Category>
     <Category name="Starter">
       <Application>Spiel wird vorbereitet</Application>
       <Status>Dateien werden kopiert...</Status>
       <Cancel>Abbrechen</Cancel>
       <CloseCancel>Soll der Start wirklich abgebrochen werden?</CloseCancel>
+      <CopyError>Die Dateien konnten nicht kopiert werden.</CopyError>
     </Category>
     <Category name="_16245">
       <_16249>Einstellungen</_16249>
