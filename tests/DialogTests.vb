@@ -65,6 +65,14 @@ Public Class DialogTests
         Assert.Equal(137, RunChild(Scenario & " http://downloads.example/Setup.exe", New StringBuilder, DataHome))
         Dim Started As String = Directory.GetFiles(DataHome, "started.txt", SearchOption.AllDirectories).Single()
         Assert.Contains("Setup.exe", File.ReadAllText(Started))
+        Assert.True(File.Exists(Path.Combine(Path.GetDirectoryName(Started), "Setup.exe")))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateDownloadReportsAFailedDownload()
+        Dim Output As New StringBuilder
+        Assert.Equal(0, RunChild("updatedownload http://downloads.example/Missing.exe", Output, NewFolder()))
+        Assert.Contains("shown MessageBoxForm", Output.ToString())
     End Sub
 
     <Fact>

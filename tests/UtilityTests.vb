@@ -74,11 +74,11 @@ Public Class UtilityTests
     <Fact>
     Public Sub CodeFileBecomesAnXmlDocument()
         Dim CodeFile As String = Path.Combine(NewFolder(), "Code.txt")
-        File.WriteAllLines(CodeFile, {"<Namespace Demo", "", "<Class Units"})
+        File.WriteAllLines(CodeFile, {"<Namespace Demo", "", "<Class Units", "<Sub Start"})
         Dim Document As XmlDocument = CodeFunctions.AnalyseCodeFile(CodeFile)
         Assert.Equal("File", Document.DocumentElement.Name)
         Assert.Equal(CodeFile, Document.DocumentElement.GetAttribute("InternalFileName"))
-        Assert.Equal({"Namespace", "Class"}, Document.DocumentElement.ChildNodes.Cast(Of XmlNode).Select(Function(N) N.Name).ToArray())
+        Assert.Equal({"Namespace", "Class", "Function"}, Document.DocumentElement.ChildNodes.Cast(Of XmlNode).Select(Function(N) N.Name).ToArray())
         Assert.False(CodeFunctions.AnalyseCodeFile(CodeFile & ".missing").DocumentElement.HasChildNodes)
     End Sub
 

@@ -101,7 +101,7 @@ Public Class ApplicationInformation
         End If
 
         Try
-            Dim ShortcutFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\Microsoft\Windows\Start Menu"
+            Dim ShortcutFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\Microsoft\Windows\Start Menu\Programs\" & Developer & "\" & ApplicationName
 
             If Directory.Exists(ShortcutFolder) = True Then
                 Directory.Delete(ShortcutFolder, True)

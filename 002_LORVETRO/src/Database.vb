@@ -28,9 +28,7 @@ Public Class Database
             If conn IsNot Nothing Then
                 conn.Close()
             End If
-            Dim S As String = "server={0};user={1};password={2};Database={3}"
-
-            Dim URL_STR = String.Format(S, URL.Server, URL.User, URL.Password, URL.Database)
+            Dim URL_STR = New MySqlConnectionStringBuilder With {.Server = URL.Server, .UserID = URL.User, .Password = URL.Password, .Database = URL.Database}.ConnectionString
             Try
                 conn = New MySqlConnection(URL_STR)
                 conn.Open()
@@ -83,6 +81,7 @@ Public Class Database
                     ResultList.Add(Reader.GetString(0))
                 End While
             Catch ex As MySqlException
+                Throw
             Finally
                 If Reader IsNot Nothing Then
                     Reader.Close()
@@ -141,7 +140,7 @@ Public Class Database
                             If Sync Then
                                 For Each Table As String In Commands.GetTables(DB2)
                                     Dim Command As New MySqlCommand("DELETE FROM " & Table, DB2.GetConnection)
-                                    Command.BeginExecuteNonQuery()
+                                    Command.ExecuteNonQuery()
                                     Dim TmpDT As DataTable = Commands.GetTable(DB1, Table)
                                     For Each Row As DataRow In TmpDT.Rows
                                         Dim MySQLQuery As String = "INSERT INTO " & Table & "(" 'Sorry
@@ -189,7 +188,7 @@ Public Class Database
                             If Sync Then
                                 For Each Table As String In Commands.GetTables(DB1)
                                     Dim Command As New MySqlCommand("DELETE FROM " & Table, DB1.GetConnection)
-                                    Command.BeginExecuteNonQuery()
+                                    Command.ExecuteNonQuery()
                                     Dim TmpDT As DataTable = Commands.GetTable(DB2, Table)
                                     For Each Row As DataRow In TmpDT.Rows
                                         Dim MySQLQuery As String = "INSERT INTO " & Table & "(" 'Sorry

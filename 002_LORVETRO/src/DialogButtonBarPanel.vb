@@ -9,8 +9,10 @@ Public Class DialogButtonBarPanel
 #Region "Overrides"
 
     Private Sub DialogButtonBarPanel_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
-        e.Graphics.DrawRectangle(New Pen(Color.FromArgb(255, 223, 223, 223)), New Rectangle(0, 0, Me.Width, 1))
-        e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(255, 240, 240, 240)), New Rectangle(0, 1, Me.Width, Me.Height - 1))
+        Using LinePen As New Pen(Color.FromArgb(255, 223, 223, 223)), FillBrush As New SolidBrush(Color.FromArgb(255, 240, 240, 240))
+            e.Graphics.DrawRectangle(LinePen, New Rectangle(0, 0, Me.Width, 1))
+            e.Graphics.FillRectangle(FillBrush, New Rectangle(0, 1, Me.Width, Me.Height - 1))
+        End Using
     End Sub
 
 #End Region

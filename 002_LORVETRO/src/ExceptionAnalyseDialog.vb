@@ -97,8 +97,14 @@ Public Class ExceptionAnalyseDialog
             Exit Sub
         End If
 
-        MySQL.SendErrorReport(AnalyseData.Message, AnalyseData.AI.ApplicationName)
-        Dim ErrorReports As List(Of ErrorReport) = MySQL.GetErrorReports
+        Dim ErrorReports As List(Of ErrorReport)
+        Try
+            MySQL.SendErrorReport(AnalyseData.Message, AnalyseData.AI.ApplicationName)
+            ErrorReports = MySQL.GetErrorReports
+        Catch
+            BackgroundWorker1.ReportProgress(1)
+            Exit Sub
+        End Try
         Dim SolutionErrors As New List(Of ErrorReport)
         For Each ErrorReport As ErrorReport In ErrorReports
             Dim Hit As Boolean = False
@@ -266,7 +272,7 @@ Public Class ExceptionAnalyseDialog
         AnalyseData.AI = AI
         AnalyseData.Exception = Exception
         AnalyseData.Message = String.Concat("Datum: ", Now.ToLongDateString, " um ", Now.ToLongTimeString, vbNewLine, "Anwendung: ", AI.ApplicationName, vbNewLine, "Version: ", AI.ApplicationVersion.ToString, vbNewLine, Exception.Message, vbNewLine, Exception.StackTrace)
-        AnalyseData.ID = Now.ToShortDateString.Replace("/", "") & Now.ToLongTimeString.Replace(";", "")
+        AnalyseData.ID = Now.ToShortDateString.Replace("/", "") & Now.ToLongTimeString.Replace(":", "")
         SupportID = AnalyseData.ID
         BackgroundWorker1.RunWorkerAsync(AnalyseData)
     End Sub

@@ -21,11 +21,14 @@ Public Class ExceptionDownload
     End Sub
 
     Private Sub FTP_Completed(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
-        If System.IO.File.Exists(Dir & "\Setup.exe") Then
+        If e.Error IsNot Nothing Then
+            MessageBox.Show(e.Error.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        ElseIf System.IO.File.Exists(Dir & "\Setup.exe") Then
             Try
                 Process.Start(Dir & "\Setup.exe")
                 Process.GetCurrentProcess.Kill()
-            Catch
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
         Me.Close()
@@ -38,7 +41,7 @@ Public Class ExceptionDownload
             Me.KryptonLabel1.Text = "Please wait."
         End If
 
-        Me.Dir = System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\" & Date.Now.ToShortDateString.Replace(":", "-") & Date.Now.ToLongTimeString.Replace(":", "-")
+        Me.Dir = System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\" & Date.Now.ToShortDateString.Replace(":", "-").Replace("/", "-") & Date.Now.ToLongTimeString.Replace(":", "-")
 
         If Not System.IO.Directory.Exists(Dir) Then
             System.IO.Directory.CreateDirectory(Dir)

@@ -16,7 +16,7 @@ Public Class ExceptionSolution
             Button2.Enabled = False
             Button2.Hide()
         End If
-        If Not System.Globalization.CultureInfo.CurrentUICulture.EnglishName.Contains("english") Then
+        If Not System.Globalization.CultureInfo.CurrentUICulture.EnglishName.Contains("German") Then
             Me.Text = "Solution to an Issue"
             Button1.Text = "Close"
             Button2.Text = "Ignore"

@@ -27,15 +27,16 @@ Public Class FileFunctions
 
     Private Shared Function GetFormattedLongText(ByVal Size As Double, ByVal Type As String)
         Dim StrSize As String = Size.ToString
+        Dim Separator As String = Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
 
-        If StrSize.Contains(",") Then
-            Dim LastPart As String = StrSize.Substring(StrSize.IndexOf(",") + 1)
+        If StrSize.Contains(Separator) Then
+            Dim LastPart As String = StrSize.Substring(StrSize.IndexOf(Separator) + 1)
 
             If LastPart.Length < 2 Then
                 StrSize = StrSize & "0"
             End If
         Else
-            StrSize = StrSize & ",00"
+            StrSize = StrSize & Separator & "00"
         End If
 
         Return StrSize & " " & Type

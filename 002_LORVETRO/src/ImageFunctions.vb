@@ -8,6 +8,7 @@ Public Class ImageFunctions
         Dim func As Bitmap = New Bitmap(Width, Height)
         Dim Grfx As Graphics = Graphics.FromImage(func)
         Grfx.DrawImage(Image, New Rectangle(0, 0, Width, Height), 0, 0, Image.Width, Image.Height, GraphicsUnit.Pixel)
+        Grfx.Dispose()
         Return func
     End Function
 
@@ -36,7 +37,7 @@ Public Class ImageFunctions
     Public Shared Function LoadImageFromUrl(ByRef URL As String) As Bitmap
         Dim HttpWebRequest As HttpWebRequest = CType(WebRequest.Create(URL), HttpWebRequest)
         Dim HttpWebRespone As HttpWebResponse = CType(HttpWebRequest.GetResponse, HttpWebResponse)
-        Dim Image As Image = Image.FromStream(HttpWebRespone.GetResponseStream)
+        Dim Image As Image = New Bitmap(Image.FromStream(HttpWebRespone.GetResponseStream))
         HttpWebRespone.Close()
         Return Image
     End Function
@@ -44,7 +45,8 @@ Public Class ImageFunctions
     Public Shared Function ResizeImageWithBorder(ByVal Image As Image, ByVal Width As Integer, ByVal Height As Integer, ByVal BorderWidth As Integer) As Bitmap
         Dim newImage As Bitmap = New Bitmap(Width, Height)
         Dim graphics As Graphics = Graphics.FromImage(newImage)
-        graphics.DrawImage(Image, New Rectangle(BorderWidth, BorderWidth, Width - 2 * BorderWidth, Height - 2 * BorderWidth), 0, 0, Image.Width - 2 * BorderWidth, Image.Height - 2 * BorderWidth, GraphicsUnit.Pixel)
+        graphics.DrawImage(Image, New Rectangle(BorderWidth, BorderWidth, Width - 2 * BorderWidth, Height - 2 * BorderWidth), 0, 0, Image.Width, Image.Height, GraphicsUnit.Pixel)
+        graphics.Dispose()
         Return newImage
     End Function
 

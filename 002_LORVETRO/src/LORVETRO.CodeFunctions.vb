@@ -60,7 +60,7 @@ Public Class CodeFunctions
 
                             ElseIf Line.Contains("<Sub") = True Then
 
-                                Dim Sub_Found = LoadClass(Lines, Index, XmlDoc)
+                                Dim Sub_Found = LoadSub(Lines, Index, XmlDoc)
                                 LineIndex = Sub_Found.NewLineIndex + 1
 
 
@@ -337,7 +337,7 @@ Public Class CodeFunctions
 
 
                         ElseIf Line.Contains("<Function") = True Then
-                            Dim Function_Found = LoadSub(Lines, LoadIndex, XMLDocument)
+                            Dim Function_Found = LoadFunction(Lines, LoadIndex, XMLDocument)
                             NewIndex = Function_Found.NewLineIndex + 1
                             Class_Element.AppendChild(Function_Found.XMLNode)
 
@@ -752,7 +752,7 @@ Public Class CodeFunctions
         Dim Variable_Element = XMLDocument.CreateElement("")
 
         If Line.Contains("@Ūɯ̡") = True Then
-            Dim Variable_TypeLenght As Integer = Line.Substring(4).IndexOf("!") - 4
+            Dim Variable_TypeLenght As Integer = Line.Substring(4).IndexOf("!")
             Dim Variable_Type As String = Line.Substring(4, Variable_TypeLenght)
             Variable_Element.SetAttribute("InternalName", Variable_Type)
             Variable_Element.SetAttribute("Type", "Variable")
@@ -762,7 +762,7 @@ Public Class CodeFunctions
                 Variable_Element.SetAttribute("Value", Variable_Value)
             End If
         ElseIf Line.Contains("@\̡Ǭ") = True Then
-            Dim Variable_TypeLenght As Integer = Line.Substring(7).IndexOf("!") - 16
+            Dim Variable_TypeLenght As Integer = Line.Substring(16).IndexOf("!")
             Dim Variable_Type As String = Line.Substring(16, Variable_TypeLenght)
             Variable_Element.SetAttribute("InternalName", Variable_Type)
             Variable_Element.SetAttribute("Type", "")

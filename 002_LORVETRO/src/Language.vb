@@ -43,6 +43,7 @@ Public Class Language
             Next
             Categories = New List(Of Category)()
             For Each CategoryNode As XmlNode In Node.ChildNodes
+                If CategoryNode.NodeType <> XmlNodeType.Element Then Continue For
                 Dim NewCategory As New Category()
                 NewCategory.Name = CategoryNode.Attributes(0).InnerText
                 NewCategory.Items = New List(Of Item)()

@@ -21,12 +21,14 @@ Public Class UpdateDownloadDialog
 
     Dim Dir As String
     Private Sub FTP_Completed(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
-        If IO.File.Exists(Dir & "Setup.exe") Then
+        If e.Error IsNot Nothing Then
+            MessageBox.Show(e.Error.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        ElseIf IO.File.Exists(Dir & "\Setup.exe") Then
             Try
-                Process.Start(Dir & "Setup.exe")
+                Process.Start(Dir & "\Setup.exe")
                 Process.GetCurrentProcess.Kill()
-            Catch
-
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
         Me.Close()
@@ -38,12 +40,12 @@ Public Class UpdateDownloadDialog
             Me.DialogTitle1.Text = "Downloading and Installing Ocelot Update"
             Me.KryptonLabel1.Text = "Update In Progress..."
         End If
-        Dir = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\Ocelot\InstallerDownloader." & Date.Now.ToShortDateString.Replace(" ", "") & ". " & Date.Now.ToLongTimeString.Replace(" ", "")
+        Dir = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\Ocelot\InstallerDownloader." & Date.Now.ToShortDateString.Replace(" ", "").Replace("/", "-") & ". " & Date.Now.ToLongTimeString.Replace(" ", "").Replace(":", "-")
         If Not IO.Directory.Exists(Dir) Then
             IO.Directory.CreateDirectory(Dir)
         End If
         My.Computer.FileSystem.CurrentDirectory = Dir
-        wcl.DownloadFileAsync(New Uri(File), Dir & "Setup.exe")
+        wcl.DownloadFileAsync(New Uri(File), Dir & "\Setup.exe")
         ProgressBar1.Style = ProgressBarStyle.Blocks
     End Sub
 End Class
