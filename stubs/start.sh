@@ -6,7 +6,7 @@
 set -euo pipefail
 root=$(cd "$(dirname "$0")/.." && pwd)
 state=${ERS_STANDINS:-/tmp/ersberlin-standins}
-web_port=18089 svn_port=18090
+web_port=18089 svn_port=18090 inner_port=18091
 bin=$root/001_ElsaNoEmergencyERSBerlin/src/bin/Debug/net48
 mkdir -p "$state"
 
@@ -81,9 +81,21 @@ rm -rf "$staging"
 mkdir -p "$www/downloads.example"
 cp "$root/stubs/Game/bin/Debug/net48/GameStandIn.exe" "$www/downloads.example/Setup.exe"
 
-# Web stand-in server; Mono's web calls reach it through http_proxy
+# The stand-in certificate for the https addresses, trusted in the user's Mono certificate store
+certs=$state/certs
+if [ ! -f "$certs/server.pfx" ]; then
+  mkdir -p "$certs"
+  openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=ERS Berlin stand-in" \
+    -addext "subjectAltName=DNS:login-service.example,DNS:updates.example" -addext "basicConstraints=critical,CA:TRUE" \
+    -keyout "$certs/server.key" -out "$certs/server.pem" 2>/dev/null
+  openssl pkcs12 -export -passout pass: -keypbe PBE-SHA1-3DES -certpbe PBE-SHA1-3DES -macalg sha1 \
+    -inkey "$certs/server.key" -in "$certs/server.pem" -out "$certs/server.pfx"
+fi
+cert-sync --quiet --user "$certs/server.pem"
+
+# Web stand-in server; Mono's web calls reach it through http_proxy (https ones as CONNECT)
 if ! curl -s -o /dev/null "http://127.0.0.1:$web_port/"; then
-  (mono "$root/stubs/Server/bin/Debug/net48/StandInServer.exe" "$web_port" "$www" "$root/stubs/users.txt" "$repo" > "$state/server.log" 2>&1 &)
+  (mono "$root/stubs/Server/bin/Debug/net48/StandInServer.exe" "$web_port" "$www" "$root/stubs/users.txt" "$repo" "$certs/server.pfx" "$inner_port" > "$state/server.log" 2>&1 &)
   for _ in $(seq 50); do curl -s -o /dev/null "http://127.0.0.1:$web_port/" && break; sleep 0.2; done
 fi
 

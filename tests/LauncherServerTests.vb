@@ -37,6 +37,47 @@ Public Class LauncherServerTests
         End Using
     End Function
 
+    ''' <summary>Runs the action with the web calls going to a listener here instead of the stand-in, and
+    ''' returns the first line of the first request (for an https address, its CONNECT); that call then fails.</summary>
+    Private Shared Function FirstRequestLine(ByVal Action As Action) As String
+        Dim Listener As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        Listener.Start()
+        Dim Proxy As IWebProxy = WebRequest.DefaultWebProxy
+        WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:" & CType(Listener.LocalEndpoint, IPEndPoint).Port)
+        Try
+            Dim Accepted As Threading.Tasks.Task(Of Sockets.TcpClient) = Listener.AcceptTcpClientAsync()
+            Action()
+            Assert.True(WaitFor(Function() Accepted.IsCompleted))
+            Using Client As Sockets.TcpClient = Accepted.Result, Reader As New StreamReader(Client.GetStream())
+                Return Reader.ReadLine()
+            End Using
+        Finally
+            WebRequest.DefaultWebProxy = Proxy
+            Listener.Stop()
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub SignInAndStatusCheckSendTheirAccountsOnlyOverTls()
+        MakeAI()
+        Using Answers As DialogWatcher = AnswerMessageBoxes("OK")
+            Dim Form As New Launcher.Login
+            Form.Show()
+            Field(Form, "KryptonTextBox1").Text = "tester"
+            Field(Form, "KryptonTextBox2").Text = "secret"
+            Assert.StartsWith("CONNECT login-service.example:443 ", FirstRequestLine(Sub() Field(Form, "KryptonButton2").PerformClick()))
+            Assert.True(WaitFor(Function() Answers.Seen.Count = 1))
+            Form.Close()
+        End Using
+        Settings.LastEM4Path = NewFolder()
+        Dim Revision As String = Path.Combine(NewFolder(), "revision.txt")
+        File.WriteAllText(Revision, "3")
+        Dim Main As New Launcher.Form1 With {.RevisionURL = New Uri(Revision).AbsoluteUri}
+        Assert.StartsWith("CONNECT updates.example:443 ", FirstRequestLine(Sub() Main.Show()))
+        Assert.True(WaitFor(Function() Field(Main, "CurrentERSStatus") = Launcher.Form1.ERSStatus.NoConnection))
+        Main.Close()
+    End Sub
+
     <Fact>
     Public Sub SignInOpensTheMainWindowSavesTheAccountAndTracksIt()
         MakeAI()

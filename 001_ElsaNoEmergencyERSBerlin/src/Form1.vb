@@ -125,7 +125,7 @@ Public Class Form1
                     Else
                         If CheckOK = True Then
                             Dim ASCII As New System.Text.UTF8Encoding()
-                            Dim Request As HttpWebRequest = WebRequest.Create("http://updates.example/Revision.php?Username=USERNAME&Password=PASSWORD")
+                            Dim Request As HttpWebRequest = WebRequest.Create("https://updates.example/Revision.php?Username=USERNAME&Password=PASSWORD")
                             Request.Method = "GET"
                             Request.ContentType = ""
                             Request.ContentLength = 0
@@ -179,7 +179,7 @@ Public Class Form1
                 Else
                     If CheckOK = True Then
                         Dim ASCII As New System.Text.UTF8Encoding()
-                        Dim Request As HttpWebRequest = WebRequest.Create("http://updates.example/Revision.php?Username=USERNAME&Password=PASSWORD")
+                        Dim Request As HttpWebRequest = WebRequest.Create("https://updates.example/Revision.php?Username=USERNAME&Password=PASSWORD")
                         Request.Method = "GET"
                         Request.ContentType = ""
                         Request.ContentLength = 0

@@ -56,7 +56,7 @@ Partial Class Login
         Me.WebBrowser1.ScrollBarsEnabled = False
         Me.WebBrowser1.Size = New System.Drawing.Size(20, 20)
         Me.WebBrowser1.TabIndex = 0
-        Me.WebBrowser1.Url = New System.Uri("http://login-service.example/pages/login_leak.php", System.UriKind.Absolute)
+        Me.WebBrowser1.Url = New System.Uri("https://login-service.example/pages/login_leak.php", System.UriKind.Absolute)
         Me.WebBrowser1.Visible = False
         Me.WebBrowser1.WebBrowserShortcutsEnabled = False
         '

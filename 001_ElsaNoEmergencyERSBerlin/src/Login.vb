@@ -93,7 +93,7 @@ Public Class Login
 
         Try
             Dim encoding As New UTF8Encoding
-            Dim request As HttpWebRequest = WebRequest.Create("http://login-service.example/req/login.php") ' man sagt die HTTP-Anfrage wird als GET/POST an eine URL gesendet und in dieser Datei dann bearbeitet
+            Dim request As HttpWebRequest = WebRequest.Create("https://login-service.example/req/login.php") ' man sagt die HTTP-Anfrage wird als GET/POST an eine URL gesendet und in dieser Datei dann bearbeitet
             request.Method = "POST"
             request.Timeout = 3000
             Dim postdata As Byte() = encoding.GetBytes("u=" & Uri.EscapeDataString(KryptonTextBox1.Text) & "&p=" & Uri.EscapeDataString(KryptonTextBox2.Text))
