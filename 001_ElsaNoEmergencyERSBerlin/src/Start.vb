@@ -8,9 +8,9 @@ Public Class Start
     Private IsAbort As Boolean = False
 
     Sub LoadLanguage()
-        Me.Text = My.Application.AI.CurrentLanguage.GetValue(en.Starter, en.Application)
-        KryptonLabel3.Text = My.Application.AI.CurrentLanguage.GetValue(en.Starter, kt.Status)
-        KryptonButton1.Text = My.Application.AI.CurrentLanguage.GetValue(en.Starter, bt.Cancel)
+        Me.Text = My.Application.AI.CurrentLanguage.GetValue(WindowKeys.Starter, WindowKeys.Application)
+        KryptonLabel3.Text = My.Application.AI.CurrentLanguage.GetValue(WindowKeys.Starter, TextKeys.Status)
+        KryptonButton1.Text = My.Application.AI.CurrentLanguage.GetValue(WindowKeys.Starter, ButtonKeys.Cancel)
     End Sub
 
     Sub New(ByVal IsERS As Boolean)
@@ -25,7 +25,7 @@ Public Class Start
 
     Private Sub Start_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If Not IsFinished = True Then
-            If Not MessageBox.Show(My.Application.AI.CurrentLanguage.GetValue(en.Starter, kt.CloseCancel), My.Application.AI.CurrentLanguage.GetValue(en.Starter, bt.Cancel), MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
+            If Not MessageBox.Show(My.Application.AI.CurrentLanguage.GetValue(WindowKeys.Starter, TextKeys.CloseCancel), My.Application.AI.CurrentLanguage.GetValue(WindowKeys.Starter, ButtonKeys.Cancel), MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                 e.Cancel = True
             Else
                 Me.DialogResult = Windows.Forms.DialogResult.Cancel
@@ -68,12 +68,12 @@ Public Class Start
 
                         File.Copy(f, sf_new, True)
 
-                        Dim make As Integer = Math.Round(l / Mergedfiles.Length * 100, 0)
-                        If make > 100 Then
-                            make = 100
+                        Dim Percent As Integer = Math.Round(l / Mergedfiles.Length * 100, 0)
+                        If Percent > 100 Then
+                            Percent = 100
                         End If
 
-                        Me.ProgressBar1.Invoke(Sub() Me.ProgressBar1.Value = make)
+                        Me.ProgressBar1.Invoke(Sub() Me.ProgressBar1.Value = Percent)
                         l = l + 1
                     End If
                 Next
@@ -93,13 +93,13 @@ Public Class Start
                     Dim Mergedfiles As Array = Directory.GetFiles(My.Settings.LastEM4Path & "\.ERSUpdateBackup\", "*.*", SearchOption.AllDirectories)
                     Dim l As Integer = 1
                     For Each f As String In Mergedfiles
-                        Dim brrg As Integer
+                        Dim Percent As Integer
                         File.Copy(f, My.Settings.LastEM4Path & "\" & f.Replace((My.Settings.LastEM4Path & "\.ERSUpdateBackup\"), ""), True)
-                        brrg = Math.Round(l / Mergedfiles.Length * 100, 0)
-                        If brrg > 100 Then
-                            brrg = 100
+                        Percent = Math.Round(l / Mergedfiles.Length * 100, 0)
+                        If Percent > 100 Then
+                            Percent = 100
                         End If
-                        Me.ProgressBar1.Invoke(Sub() Me.ProgressBar1.Value = brrg)
+                        Me.ProgressBar1.Invoke(Sub() Me.ProgressBar1.Value = Percent)
                         l = l + 1
                     Next
                 End If
@@ -135,7 +135,7 @@ Public Class Start
             IsFinished = True
             Me.Close()
         ElseIf e.ProgressPercentage = 99 Then
-            MessageBox.Show(My.Application.AI.CurrentLanguage.GetValue(en.Starter, kt.CopyError), My.Application.AI.CurrentLanguage.GetValue(en.Starter, en.Application), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(My.Application.AI.CurrentLanguage.GetValue(WindowKeys.Starter, TextKeys.CopyError), My.Application.AI.CurrentLanguage.GetValue(WindowKeys.Starter, WindowKeys.Application), MessageBoxButtons.OK, MessageBoxIcon.Error)
             IsFinished = True
             IsAbort = True
             Me.Close()
