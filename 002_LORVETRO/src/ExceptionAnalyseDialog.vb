@@ -261,7 +261,7 @@ Public Class ExceptionAnalyseDialog
     End Sub
 #End Region
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ExceptionAnalyseDialog_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If SupportID IsNot Nothing Then Exit Sub 'Mono raises Load again when ShowInTaskbar recreates the window
         If Not (CultureInfo.CurrentUICulture.EnglishName.Contains("German")) Then
             Me.Text = "Analyzing Exception..."

@@ -34,7 +34,7 @@ Public Class ExceptionDownload
         Me.Close()
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub ExceptionDownload_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If Not CultureInfo.CurrentUICulture.EnglishName.Contains("Russian") Then
             Me.Text = "Upgrading"
             Me.DialogTitle1.Text = "Upgrading programm"

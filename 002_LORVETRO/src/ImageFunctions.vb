@@ -5,11 +5,11 @@ Imports System.IO
 Public Class ImageFunctions
 
     Public Shared Function ResizeImage(ByVal Image As Image, ByVal Width As Integer, ByVal Height As Integer) As Bitmap
-        Dim func As Bitmap = New Bitmap(Width, Height)
-        Dim Grfx As Graphics = Graphics.FromImage(func)
+        Dim ResizedImage As Bitmap = New Bitmap(Width, Height)
+        Dim Grfx As Graphics = Graphics.FromImage(ResizedImage)
         Grfx.DrawImage(Image, New Rectangle(0, 0, Width, Height), 0, 0, Image.Width, Image.Height, GraphicsUnit.Pixel)
         Grfx.Dispose()
-        Return func
+        Return ResizedImage
     End Function
 
 
@@ -36,9 +36,9 @@ Public Class ImageFunctions
 
     Public Shared Function LoadImageFromUrl(ByRef URL As String) As Bitmap
         Dim HttpWebRequest As HttpWebRequest = CType(WebRequest.Create(URL), HttpWebRequest)
-        Dim HttpWebRespone As HttpWebResponse = CType(HttpWebRequest.GetResponse, HttpWebResponse)
-        Dim Image As Image = New Bitmap(Image.FromStream(HttpWebRespone.GetResponseStream))
-        HttpWebRespone.Close()
+        Dim HttpWebResponse As HttpWebResponse = CType(HttpWebRequest.GetResponse, HttpWebResponse)
+        Dim Image As Image = New Bitmap(Image.FromStream(HttpWebResponse.GetResponseStream))
+        HttpWebResponse.Close()
         Return Image
     End Function
 

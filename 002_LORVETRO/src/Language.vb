@@ -17,7 +17,7 @@ Public Class Language
         Public DisplayName As String
         Public FileName As String
         Public Categories As List(Of Category)
-        Public AI As Applicationinformation
+        Public AI As ApplicationInformation
         Public Event LanguageChanged()
         Public Sub New(ByVal FileName As String, ByVal ApplicationInformation As ApplicationInformation)
             AI = ApplicationInformation
@@ -156,8 +156,8 @@ Public Class Language
         Public Function GetValue(ByVal Category As String, ByVal Item As String) As String
             For Each cat As Category In Categories
                 If cat.Name = Category Then
-                    For Each sit As Item In cat.Items
-                        If sit.Name = Item Then Return sit.Value
+                    For Each CategoryItem As Item In cat.Items
+                        If CategoryItem.Name = Item Then Return CategoryItem.Value
                     Next
                 End If
             Next

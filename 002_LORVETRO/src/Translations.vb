@@ -3,7 +3,7 @@ Namespace Translations
     Public Class LanguageStrings
 
         ''' <summary>The words that a culture's EnglishName contains.</summary>
-        Public Class ServerNames
+        Public Class CultureNames
             Public Const English As String = "English"
         End Class
 

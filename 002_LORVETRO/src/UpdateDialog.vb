@@ -15,7 +15,7 @@ Public Class UpdateDialog
     End Sub
 
     Private Sub UpdateDialog_Load(sender As Object, e As EventArgs) Handles Me.Load
-        If Not System.Globalization.CultureInfo.CurrentUICulture.EnglishName.Contains(Translations.LanguageStrings.ServerNames.English) Then
+        If Not System.Globalization.CultureInfo.CurrentUICulture.EnglishName.Contains(Translations.LanguageStrings.CultureNames.English) Then
             Button1.Text = "Нет"
             Button2.Text = "Да"
             Me.Text = "Обновление"

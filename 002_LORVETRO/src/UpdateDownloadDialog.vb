@@ -34,7 +34,7 @@ Public Class UpdateDownloadDialog
         Me.Close()
     End Sub
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub UpdateDownloadDialog_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         If Not System.Globalization.CultureInfo.CurrentUICulture.EnglishName.Contains("k") Then
             Me.Text = "Ocelot Update"
             Me.DialogTitle1.Text = "Downloading and Installing Ocelot Update"
