@@ -1,4 +1,3 @@
-Imports ElsaNo.Emergency.ERSBerlin.Emergency
 Imports System.IO
 Imports Microsoft.Win32
 
@@ -38,17 +37,17 @@ Public Class Emergency
     Public Shared Function GetEM4Path() As String
         Dim R = ""
         Try
-            For Each SubKey As String In Registry.LocalMachine.OpenSubKey(("Software\Microsoft\Windows\CurrentVersion\Uninstall")).GetSubKeyNames()
+            For Each SubKey As String In Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Uninstall").GetSubKeyNames()
                 Dim DisplayName As String
                 Dim UninsPath As String
                 Try
-                    Using Key As RegistryKey = Registry.LocalMachine.OpenSubKey(("Software\Microsoft\Windows\CurrentVersion\Uninstall\") & SubKey)
+                    Using Key As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Uninstall\" & SubKey)
                         DisplayName = Key.GetValue("DisplayName")
                         UninsPath = Key.GetValue("UninstallString")
                     End Using
-                    If DisplayName = ("Stars 4") Then
+                    If DisplayName = "Stars 4" Then
                         R = UninsPath
-                    ElseIf DisplayName = ("Emergency %show_version%") Then
+                    ElseIf DisplayName = "Emergency %show_version%" Then
                         R = UninsPath
                     End If
                 Catch
@@ -64,17 +63,17 @@ Public Class Emergency
     Private Shared Function GetEM4Path32() As String
         Dim r = ""
         Try
-            For Each SubKey As String In Registry.LocalMachine.OpenSubKey(("SOFTWARE\Wow6432Node\Microsoft\Windows\CurrentVersion\Uninstall")).GetSubKeyNames()
+            For Each SubKey As String In Registry.LocalMachine.OpenSubKey("SOFTWARE\Wow6432Node\Microsoft\Windows\CurrentVersion\Uninstall").GetSubKeyNames()
                 Dim DisplayName As String
                 Dim UninsPath As String
                 Try
-                    Using Key As RegistryKey = Registry.LocalMachine.OpenSubKey(("SOFTWARE\Wow6432Node\Microsoft\Windows\CurrentVersion\Uninstall\") & SubKey)
+                    Using Key As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Wow6432Node\Microsoft\Windows\CurrentVersion\Uninstall\" & SubKey)
                         DisplayName = Key.GetValue("DisplayName")
                         UninsPath = Key.GetValue("UninstallString")
                     End Using
-                    If DisplayName = ("Stars 4") Then
+                    If DisplayName = "Stars 4" Then
                         r = UninsPath
-                    ElseIf DisplayName = ("Emergency %show_version%") Then
+                    ElseIf DisplayName = "Emergency %show_version%" Then
                         r = UninsPath
                     End If
                 Catch

@@ -14,7 +14,7 @@ Public Class FirstInstall
     Dim ImageSrc As String
     Dim ImageURL As String
     Dim TBM As Microsoft.WindowsAPICodePack.Taskbar.TaskbarManager
-    Dim Loaded As Object = False
+    Dim Loaded As Boolean = False
     Dim DebugMode As Boolean = False
 
     Public Function LoadLanguage()
@@ -95,7 +95,6 @@ Public Class FirstInstall
         AddHandler Extractor.Extracting, AddressOf SevenZip_ProgressChanged
         AddHandler Extractor.ExtractionFinished, AddressOf SevenZip_Finished
         Extractor.BeginExtractFiles(TargetPath, EntryIndexes.ToArray())
-        Dim Encoding As New System.Text.UTF8Encoding()
         Dim request As HttpWebRequest
         Dim response As HttpWebResponse = Nothing
 
@@ -128,7 +127,7 @@ Public Class FirstInstall
     End Function
 
     Private Sub SevenZip_ProgressChanged(sender As Object, e As SevenZip.ProgressEventArgs)
-        ProgressBar1.Value = 80 + Math.Round(0.2 * CType(e, PercentDoneEventArgs).PercentDone, 0)
+        ProgressBar1.Value = 80 + Math.Round(0.2 * e.PercentDone, 0)
         If Loaded = True Then
             If Microsoft.WindowsAPICodePack.Taskbar.TaskbarManager.IsPlatformSupported Then
                 TBM.SetProgressValue(ProgressBar1.Value, 100)

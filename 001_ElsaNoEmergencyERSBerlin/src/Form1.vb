@@ -124,7 +124,6 @@ Public Class Form1
                         End If
                     Else
                         If CheckOK = True Then
-                            Dim ASCII As New System.Text.UTF8Encoding()
                             Dim Request As HttpWebRequest = WebRequest.Create("https://updates.example/Revision.php?Username=USERNAME&Password=PASSWORD")
                             Request.Method = "GET"
                             Request.ContentType = ""
@@ -178,7 +177,6 @@ Public Class Form1
                     End If
                 Else
                     If CheckOK = True Then
-                        Dim ASCII As New System.Text.UTF8Encoding()
                         Dim Request As HttpWebRequest = WebRequest.Create("https://updates.example/Revision.php?Username=USERNAME&Password=PASSWORD")
                         Request.Method = "GET"
                         Request.ContentType = ""
@@ -513,8 +511,7 @@ Public Class Form1
         Dim charCount As Integer = utf8Decode.GetCharCount(todecodeByte, 0, todecodeByte.Length)
         Dim decodedChar = New [Char](charCount - 1) {}
         utf8Decode.GetChars(todecodeByte, 0, todecodeByte.Length, decodedChar, 0)
-        Dim result = New [String](decodedChar)
-        Return result
+        Return New String(decodedChar)
     End Function
 
     Public Function Wait(ByVal mSek As Long)

@@ -9,7 +9,7 @@ Public Class Install
     Dim CurFileIndex As Integer = 0
     Dim Changes As String
     Dim TBM As Microsoft.WindowsAPICodePack.Taskbar.TaskbarManager
-    Dim Loaded As Object = False
+    Dim Loaded As Boolean = False
     Dim DebugMode As Boolean = False
     Dim DownloadText As String = ""
 

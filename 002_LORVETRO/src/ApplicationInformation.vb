@@ -151,11 +151,7 @@ Public Class ApplicationInformation
         End If
 
         Try
-            Dim Client As New WebClient
-            Dim Now1 As DateTime = Now
             Try
-                Dim MyUtf8Encoding As UTF8Encoding = New UTF8Encoding
-
                 Dim request As HttpWebRequest = HttpWebRequest.Create("http://www.contoso-tools.example/getip.php")
                 request.Method = "POST"
                 request.ContentType = ""

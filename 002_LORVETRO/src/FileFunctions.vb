@@ -5,7 +5,6 @@ Public Class FileFunctions
 
     Public Shared Function GetFormattedSize(ByVal Size As Long) As String
 
-        Dim StrSize As String = Size.ToString
         Dim TextSize As String
 
         If Size < 1024 Then

@@ -23,15 +23,14 @@ Public Class ImageFunctions
         If Bitmap.Width > Bitmap.Height Then
             NewWidth = MaxWidthOrHeight
             oldHeight = Bitmap.Height
-            NewHeight = ((oldHeight / (Bitmap.Width / MaxWidthOrHeight)))
+            NewHeight = oldHeight / (Bitmap.Width / MaxWidthOrHeight)
         Else
             NewHeight = MaxWidthOrHeight
             oldWidth = Bitmap.Width
-            NewWidth = ((oldWidth / (Bitmap.Height / MaxWidthOrHeight)))
+            NewWidth = oldWidth / (Bitmap.Height / MaxWidthOrHeight)
         End If
 
-        Dim GivenSize As Size = New Size(NewWidth, NewHeight)
-        Return GivenSize
+        Return New Size(NewWidth, NewHeight)
     End Function
 
     Public Shared Function LoadImageFromUrl(ByRef URL As String) As Bitmap

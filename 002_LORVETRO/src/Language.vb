@@ -47,7 +47,6 @@ Public Class Language
                 Dim NewCategory As New Category()
                 NewCategory.Name = CategoryNode.Attributes(0).InnerText
                 NewCategory.Items = New List(Of Item)()
-                Dim ContextMenuItems As New KryptonContextMenuItems()
                 For Each ItemNode As XmlNode In CategoryNode.ChildNodes
                     Dim NewItem As New Item()
                     NewItem.Name = ItemNode.Name

@@ -17,24 +17,13 @@ Public Structure ArchiveFileInfo
     Public Property Size As ULong
 End Structure
 
-Public Class PercentDoneEventArgs
+Public Class ProgressEventArgs
     Inherits EventArgs
 
     Public ReadOnly Property PercentDone As Byte
 
     Public Sub New(PercentDone As Byte)
         Me.PercentDone = PercentDone
-    End Sub
-End Class
-
-Public Class ProgressEventArgs
-    Inherits PercentDoneEventArgs
-
-    Public ReadOnly Property PercentDelta As Byte
-
-    Public Sub New(PercentDone As Byte, PercentDelta As Byte)
-        MyBase.New(PercentDone)
-        Me.PercentDelta = PercentDelta
     End Sub
 End Class
 
@@ -77,7 +66,7 @@ Public Class SevenZipExtractor
         Dim Worker As New Thread(
             Sub()
                 Try
-                    ExtractFiles(Directory, Indexes, Sub(Done, Delta) Context.Post(Sub() RaiseEvent Extracting(Me, New ProgressEventArgs(Done, Delta)), Nothing))
+                    ExtractFiles(Directory, Indexes, Sub(Done) Context.Post(Sub() RaiseEvent Extracting(Me, New ProgressEventArgs(Done)), Nothing))
                 Finally
                     Context.Post(Sub() RaiseEvent ExtractionFinished(Me, EventArgs.Empty), Nothing)
                 End Try
@@ -86,9 +75,8 @@ Public Class SevenZipExtractor
         Worker.Start()
     End Sub
 
-    Private Sub ExtractFiles(Directory As String, Indexes() As Integer, Progress As Action(Of Byte, Byte))
+    Private Sub ExtractFiles(Directory As String, Indexes() As Integer, Progress As Action(Of Byte))
         Dim Entries As List(Of IArchiveEntry) = Archive.Entries.ToList()
-        Dim LastPercent As Byte = 0
         For Number As Integer = 0 To Indexes.Length - 1
             Dim Entry As IArchiveEntry = Entries(Indexes(Number))
             Dim Target As String = Path.Combine(Directory, Entry.Key)
@@ -101,8 +89,7 @@ Public Class SevenZipExtractor
                 End Using
             End If
             Dim Percent As Byte = CByte((Number + 1) * 100 \ Indexes.Length)
-            If Progress IsNot Nothing Then Progress(Percent, CByte(Percent - LastPercent))
-            LastPercent = Percent
+            If Progress IsNot Nothing Then Progress(Percent)
         Next
     End Sub
 
