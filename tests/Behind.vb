@@ -3,7 +3,7 @@ Imports System.Runtime.Serialization
 Imports Launcher = ElsaNo.Emergency.ERSBerlin
 
 ''' <summary>
-''' The state past the licence check (see JOBS.md): an ApplicationInformation made without its constructor,
+''' The state past the licence check: an ApplicationInformation made without its constructor,
 ''' its fields filled as the constructor fills them after the check, the languages loaded with
 ''' Language.LanguageFile and handed to the launcher's My.Application.AI. Plus the message pump the forms need.
 ''' </summary>

@@ -1,6 +1,6 @@
 Imports MySql.Data.MySqlClient
 
-' L3/L4: Database.Connection, Commands and DualDB on the MariaDB that stubs/start.sh runs.
+' Database.Connection, Commands and DualDB on the MariaDB that stubs/start.sh runs.
 Public Class DatabaseTests
 
     Private Shared Function Connect(ByVal Database As String, Optional ByVal Password As String = "<db-password>") As Database.Connection

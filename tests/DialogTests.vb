@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports System.Text
 Imports System.Threading
 
-' L1, L5, L6, L9: ApplicationInformation's update check and counter, the exception and update dialogs,
+' ApplicationInformation's update check and counter, the exception and update dialogs,
 ' LORVETRO's own controls and forms.
 Public Class DialogTests
 

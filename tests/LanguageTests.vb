@@ -1,4 +1,4 @@
-' L2: the XML language files, their values and the language drop-down.
+' The XML language files, their values and the language drop-down.
 Public Class LanguageTests
 
     <Fact>

@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports Launcher = ElsaNo.Emergency.ERSBerlin
 Imports Microsoft.Win32
 
-' E8-E16: the launcher's local jobs, through its own forms, behind the licence.
+' The launcher's local jobs, through its own forms, behind the licence.
 Public Class LauncherLocalTests
 
     Private Shared ReadOnly Settings As Launcher.My.MySettings = Launcher.My.MySettings.Default

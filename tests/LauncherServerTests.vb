@@ -3,7 +3,7 @@ Imports System.Text
 Imports MySql.Data.MySqlClient
 Imports Launcher = ElsaNo.Emergency.ERSBerlin
 
-' E2-E8 end to end: the launcher's forms against the stand-in web server, SVN server and MariaDB.
+' End to end: the launcher's forms against the stand-in web server, SVN server and MariaDB.
 Public Class LauncherServerTests
 
     Private Const Repository As String = "http://svn.mod-updates.example/svn/languages"

@@ -2,7 +2,7 @@ Imports System.Text
 
 Public Class LauncherStartTests
 
-    ' E1: the built launcher starts, its startup takes the game folder from the uninstall entry (E14) and
+    ' The built launcher starts, its startup takes the game folder from the uninstall entry and
     ' creates ApplicationInformation, whose licence check shows LicenseForm; closing it ends the process.
     <Fact>
     Public Sub StartShowsLicenseFormAndClosingItEndsTheProcess()

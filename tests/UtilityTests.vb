@@ -2,7 +2,7 @@ Imports System.Globalization
 Imports System.Threading
 Imports System.Xml
 
-' L7/L8: LORVETRO's utilities on real input, and CodeFunctions.AnalyseCodeFile.
+' LORVETRO's utilities on real input, and CodeFunctions.AnalyseCodeFile.
 Public Class UtilityTests
 
     <Fact>
