@@ -146,9 +146,8 @@ Public Class Install
             End If
         Else
             Dim Dir As String = My.Settings.LastEM4Path
-            Dim NewFileCount1 As Long = IOFunctions.CountFilesInDirectory(Dir & "\.ERSUpdate", True)
             My.Settings.LastCheck = Now
-            My.Settings.LastFileCount = NewFileCount1
+            My.Settings.LastFileCount = IOFunctions.CountFilesInDirectory(Dir & "\.ERSUpdate", True)
             My.Settings.Save()
             IsFinished = True
             KryptonLabel3.Text = My.Application.AI.CurrentLanguage.GetValue("Install", "SuccessTxt")

@@ -168,11 +168,11 @@ Public Class Database
                                             rcounter += 1
                                         Next
                                         MySQLQuery = MySQLQuery & ")"
-                                        Dim C3 As New MySqlCommand(MySQLQuery, DB2.GetConnection)
+                                        Dim InsertCommand As New MySqlCommand(MySQLQuery, DB2.GetConnection)
                                         For Each Arg As MysqlArg In ArgList
-                                            C3.Parameters.AddWithValue(Arg.Name, Arg.Value)
+                                            InsertCommand.Parameters.AddWithValue(Arg.Name, Arg.Value)
                                         Next
-                                        C3.ExecuteNonQuery()
+                                        InsertCommand.ExecuteNonQuery()
                                     Next ' ROW
                                 Next ' TABLE 
                             End If
@@ -216,11 +216,11 @@ Public Class Database
                                             rcounter += 1
                                         Next
                                         MySQLQuery = MySQLQuery & ")"
-                                        Dim C3 As New MySqlCommand(MySQLQuery, DB1.GetConnection)
+                                        Dim InsertCommand As New MySqlCommand(MySQLQuery, DB1.GetConnection)
                                         For Each Arg As MysqlArg In ArgList
-                                            C3.Parameters.AddWithValue(Arg.Name, Arg.Value)
+                                            InsertCommand.Parameters.AddWithValue(Arg.Name, Arg.Value)
                                         Next
-                                        C3.ExecuteNonQuery()
+                                        InsertCommand.ExecuteNonQuery()
                                     Next ' ROW
                                 Next ' TABLE
                             End If
