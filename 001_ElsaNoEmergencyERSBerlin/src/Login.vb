@@ -106,13 +106,13 @@ Public Class Login
             Dim response As HttpWebResponse = CType(request.GetResponse(), HttpWebResponse) ' Antwort speichern
             Dim responseStream As Stream = response.GetResponseStream() ' Antwort zur Bearbeitung vorbereiten
             Dim sr As New StreamReader(responseStream, System.Text.Encoding.Default) ' Antwort holen und in String packen
-            Dim strList As String = sr.ReadToEnd()
+            Dim responseText As String = sr.ReadToEnd()
 
             sr.Close()
             responseStream.Close() ' Antwort-Stream schließen
             response.Close() ' Repsonse-Objekt schließen
 
-            BackgroundWorker1.ReportProgress(100, strList)
+            BackgroundWorker1.ReportProgress(100, responseText)
         Catch ex As Exception
             BackgroundWorker1.ReportProgress(99, ex)
         End Try
@@ -120,8 +120,8 @@ Public Class Login
 
     Private Sub BackgroundWorker1_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundWorker1.ProgressChanged
         If e.ProgressPercentage = 100 Then
-            Dim strList As String = e.UserState
-            If strList = "true" Then
+            Dim responseText As String = e.UserState
+            If responseText = "true" Then
                 If Environment.GetCommandLineArgs().Contains("--leitstelle") Then
                     Dim startDialog As New Start(True)
                     If startDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
